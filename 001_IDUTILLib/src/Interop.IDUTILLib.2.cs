@@ -142,6 +142,44 @@ namespace IDUTILLib
 			}
 		}
 
+		event IcardEvents_CardInsertedEventHandler IcardEvents_Event.CardInserted
+		{
+			add { add_CardInserted(value); }
+			remove { remove_CardInserted(value); }
+		}
+
+		event IcardEvents_CardRemovedEventHandler IcardEvents_Event.CardRemoved
+		{
+			add { add_CardRemoved(value); }
+			remove { remove_CardRemoved(value); }
+		}
+
+		// Unadvises every sink still advised and releases the connection point.
+		public void Finalize()
+		{
+			Monitor.Enter(this);
+			try
+			{
+				if (m_ConnectionPoint == null)
+				{
+					return;
+				}
+				foreach (IcardEvents_SinkHelper icardEvents_SinkHelper in m_aEventSinkHelpers)
+				{
+					m_ConnectionPoint.Unadvise(icardEvents_SinkHelper.m_dwCookie);
+				}
+				m_aEventSinkHelpers.Clear();
+				Marshal.ReleaseComObject(m_ConnectionPoint);
+			}
+			catch (Exception)
+			{
+			}
+			finally
+			{
+				Monitor.Exit(this);
+			}
+		}
+
 		public void Dispose()
 		{
 			Finalize();

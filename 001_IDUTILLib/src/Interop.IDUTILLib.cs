@@ -47,8 +47,31 @@ namespace IDUTILLib
     [ComImport, Guid("55121C22-6AD2-43B3-9AB0-73C222156560"), TypeLibType((short) 0x1040)]
     public interface Icard
     {
+        [DispId(1)]
+        string personalCode { [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall), DispId(1)] get; }
+        [DispId(2)]
+        string firstName1 { [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall), DispId(2)] get; }
+        [DispId(3)]
+        string firstName2 { [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall), DispId(3)] get; }
+        [DispId(4)]
+        string familyName { [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall), DispId(4)] get; }
         [MethodImpl(MethodImplOptions.InternalCall), DispId(5)]
         void ReadCard();
+    }
+
+    /// <summary>
+    /// The coclass interface: <c>new card()</c> creates a cardClass.
+    /// </summary>
+    [ComImport, Guid("55121C22-6AD2-43B3-9AB0-73C222156560"), CoClass(typeof(cardClass))]
+    public interface card : Icard, IcardEvents_Event
+    {
+    }
+
+    [ComEventInterface(typeof(IcardEvents), typeof(IcardEvents_EventProvider)), ComVisible(false), TypeLibType((short) 0x10)]
+    public interface IcardEvents_Event
+    {
+        event IcardEvents_CardInsertedEventHandler CardInserted;
+        event IcardEvents_CardRemovedEventHandler CardRemoved;
     }
 
     /// <summary>
@@ -76,7 +99,17 @@ namespace IDUTILLib
     [ComImport, ClassInterface(ClassInterfaceType.None), ComSourceInterfaces("IDUTILLib.IcardEvents\0\0"), TypeLibType((short) 2), Guid("7F9F89F2-F12B-4B25-9C69-7358F38B898B")]
     public class cardClass : Icard, card, IcardEvents_Event
     {
+        [DispId(1)]
+        public virtual extern string personalCode { [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall), DispId(1)] get; }
+        [DispId(2)]
+        public virtual extern string firstName1 { [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall), DispId(2)] get; }
+        [DispId(3)]
+        public virtual extern string firstName2 { [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall), DispId(3)] get; }
+        [DispId(4)]
+        public virtual extern string familyName { [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall), DispId(4)] get; }
         [MethodImpl(MethodImplOptions.InternalCall), DispId(5)]
         public virtual extern void ReadCard();
+        public virtual extern event IcardEvents_CardInsertedEventHandler CardInserted;
+        public virtual extern event IcardEvents_CardRemovedEventHandler CardRemoved;
     }
 }

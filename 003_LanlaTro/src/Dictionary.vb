@@ -1,5 +1,5 @@
 ''' <summary>
-''' Text table for the interface. Each key holds one text per language code, and get_str returns the
+''' Text table for the interface. Each key holds one text per language code, and str returns the
 ''' text for the current Lang. Keys are kept in insertion order.
 ''' </summary>
 Public Class Dictionary
@@ -28,7 +28,7 @@ Public Class Dictionary
     Public Structure Dict_vaste
 
         ''' <summary>
-        ''' Compared with Dict_lang in get_str, so it must use the same codes as Dict_langs.
+        ''' Compared with Dict_lang in str, so it must use the same codes as Dict_langs.
         ''' </summary>
         Public str_Lang As String
         Public str_Vaste As String
@@ -53,7 +53,7 @@ Public Class Dictionary
     ''' </summary>
     Public Dict_lang As String = "est"
     ''' <summary>
-    ''' The value is not checked against Dict_langs. A code that no entry holds makes every get_str
+    ''' The value is not checked against Dict_langs. A code that no entry holds makes every str
     ''' call return the missing-text marker.
     ''' </summary>
     Public Property Lang() As String
@@ -119,10 +119,10 @@ Public Class Dictionary
 
     ''' <summary>
     ''' Returns the text for the key in the current language, then fills {0}, {1}, ... from str_args
-    ''' in order. Example with Lang "eng": get_str("kuni {0} küsimust", "20") gives "up to 20
+    ''' in order. Example with Lang "eng": str("kuni {0} küsimust", "20") gives "up to 20
     ''' questions".
     ''' </summary>
-    Public Function get_str(ByVal str_v2ljend As String, ByVal ParamArray str_args() As String) As String
+    Public Function str(ByVal str_v2ljend As String, ByVal ParamArray str_args() As String) As String
 
         Dim res As String = Dict_lang
         ' Returned when the key is unknown or has no text in the current language. Callers get
@@ -150,7 +150,7 @@ Public Class Dictionary
             res_s = res_s.Replace("{" & step_m.ToString & "}", elem)
             step_m += 1
         Next
-        get_str = res_s
+        str = res_s
     End Function
 
     ''' <summary>
@@ -273,7 +273,7 @@ Public Class Dictionary
         set_str("Küsimuse loomine ebaõnnestus!", "eng", "Generatin a question failed!")
         set_str("Küsimuse loomine ebaõnnestus!", "rus", "Создать вопрос не удалось!")
 
-        ' The key keeps the unfilled {0}, and the group is passed to get_str as an argument.
+        ' The key keeps the unfilled {0}, and the group is passed to str as an argument.
         set_str("Grupis {0} ei ole piisavalt küsimusi selle pileti jaoks!", "est", "Grupis {0} ei ole piisavalt küsimusi selle pileti jaoks!")
         set_str("Grupis {0} ei ole piisavalt küsimusi selle pileti jaoks!", "eng", "There is no required number of questions in group {0} for this ticket!")
         set_str("Grupis {0} ei ole piisavalt küsimusi selle pileti jaoks!", "rus", "В группе {0} недостаточно вопросов для этого билета!")

@@ -171,6 +171,13 @@ Public Class Dictionary
 
     End Function
 
+    ''' <summary>
+    ''' The name Form1 and Testitulemused call get_str by.
+    ''' </summary>
+    Public Function Str(ByVal str_v2ljend As String, ByVal ParamArray str_args() As String) As String
+        Return get_str(str_v2ljend, str_args)
+    End Function
+
     Public Sub New()
 
         ' Every text is loaded at construction, with three languages per phrase. Keys must equal

@@ -159,7 +159,7 @@ Public Class Testiinfo
             End If
         End Set
     End Property
-    Default Public ReadOnly Property GTI_Grupid(ByVal sID As Integer) As Pilet
+    Default Public ReadOnly Property Item(ByVal sID As Integer) As Pilet
         Get
             Dim tmp As Pilet
             ' For an index out of range the getter ends without a value, so it gives an empty
