@@ -645,8 +645,7 @@ Public Class Form1
                 If dbstatus = True Then
                     If DBOK = False Or PixOK = False Then
                         MsgBox(DICT.get_str("GETA_01") & BinKaust & LogiFail & vbCrLf & "Errnum: GETA_01", MsgBoxStyle.Critical Or MsgBoxStyle.OKOnly, DICT.get_str("Viga"))
-                        Application.Exit()
-                        Exit Sub
+                        End
                     End If
                 End If
             End If
@@ -664,18 +663,16 @@ Public Class Form1
                 Else
                     MsgBox(DICT.get_str("GETA_03") & vbCrLf & "Errnum: GETA_03", MsgBoxStyle.Critical Or MsgBoxStyle.OKOnly, DICT.get_str("Viga"))
                 End If
-                Application.Exit()
-                Exit Sub
+                End
             End If
         Else
             If dbstatus = True Then
                 MsgBox(DICT.get_str("GETA_02") & vbCrLf & "Errnum: GETA_04", MsgBoxStyle.Critical Or MsgBoxStyle.OKOnly, DICT.get_str("Viga"))
             Else
-                MsgBox(DICT.get_str("GETA_04") & vbCrLf & "Errnum: GETA_05", MsgBoxStyle.Critical Or MsgBoxStyle.OKOnly, DICT.get_str("Viga"))
+                MsgBox(DICT.get_str("GETA_03") & vbCrLf & "Errnum: GETA_05", MsgBoxStyle.Critical Or MsgBoxStyle.OKOnly, DICT.get_str("Viga"))
             End If
             Application.DoEvents()
-            Application.Exit()
-            Exit Sub
+            End
         End If
         Try
             Myconnect = New OleDbConnection(JETACCESS)
@@ -687,7 +684,7 @@ Public Class Form1
             Myconnect.Close()
         Catch ex As Exception
             MsgBox(DICT.get_str("GETA_06") & vbCrLf & "Errnum: GETA_06", MsgBoxStyle.Critical Or MsgBoxStyle.OKOnly, DICT.get_str("Viga"))
-            Application.Exit()
+            End
         Finally
             If Myconnect.State = ConnectionState.Closed = False Then Myconnect.Close()
             If Myconnect Is Nothing = False Then Myconnect = Nothing

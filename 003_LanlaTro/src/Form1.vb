@@ -1032,7 +1032,7 @@ Public Class Form1
                 ' and NO_PIX_PATH become True when their key was found.
                 If bConf = True And (NO_DB_PATH = False Or NO_PIX_PATH = False) Then
                     MsgBox(Dict.str("GETA_01") & vbCrLf & "Errnum: GETA_01", MsgBoxStyle.Critical, Dict.str("Viga"))
-                    Application.Exit()
+                    End
                 End If
             End If
         End If
@@ -1046,12 +1046,12 @@ Public Class Form1
             Else
                 If bConf = True Then MsgBox(Dict.str("GETA_02") & vbCrLf & "Errnum: GETA_02", MsgBoxStyle.Critical, Dict.str("Viga")) _
                                     Else MsgBox(Dict.str("GETA_03") & vbCrLf & "Errnum: GETA_03", MsgBoxStyle.Critical, Dict.str("Viga"))
-                Application.Exit()
+                End
             End If
         Else
             If bConf = True Then MsgBox(Dict.str("GETA_02") & vbCrLf & "Errnum: GETA_04", MsgBoxStyle.Critical, Dict.str("Viga")) _
                                     Else MsgBox(Dict.str("GETA_03") & vbCrLf & "Errnum: GETA_05", MsgBoxStyle.Critical, Dict.str("Viga"))
-            Application.Exit()
+            End
         End If
         ' Kui andmebaas on olemas saamegi programmi litsentsi küsimisega edasi minna
         ' Kui litsents puudub siis annab programm vastava teate ja väljub
@@ -1063,7 +1063,7 @@ Public Class Form1
             Accessing.Close()
         Catch ex As Exception
             MsgBox(Dict.str("GETA_06") & vbCrLf & "Errnum: GETA_06", MsgBoxStyle.Critical, Dict.str("Viga"))
-            Application.Exit()
+            End
         Finally
             If Accessing.State = ConnectionState.Closed = False Then Accessing.Close()
             If Not Accessing Is Nothing Then Accessing = Nothing
@@ -1076,9 +1076,7 @@ Public Class Form1
             Next
             If LITRFY = "" Then
                 MsgBox(Dict.str("GETA_07"), MsgBoxStyle.Critical, Dict.str("LITSENSEERIMATA PROGRAMM"))
-                Application.Exit()
-                ' Exit Sub is needed because Application.Exit does not end this method by itself.
-                Exit Sub
+                End
             End If
             Me.Text = Dict.str("Liiklustestid: ") & " " & LITRFY
         End If

@@ -1164,7 +1164,7 @@ Public Class Form1
                 If is_conf_file Then
                     If Not gotDBP Or Not gotpicsp Then
                         MsgBox(Dict.Str("GETA_01") & vbCrLf & "Errnum: GETA_01", 16, Dict.Str("Viga")) 'VIGA: konfi asukoha määramine
-                        Application.Exit()
+                        End
                     End If
                 End If
 
@@ -1185,7 +1185,7 @@ Public Class Form1
                 Else
                     MsgBox(Dict.Str("GETA_03") & vbCrLf & "Errnum: GETA_03", 16, Dict.Str("Viga")) 'VIGA: andmebaasi pole, konffaili negatiivne
                 End If
-                Application.Exit()
+                End
             End If
         Else
             If is_conf_file Then
@@ -1193,7 +1193,7 @@ Public Class Form1
             Else
                 MsgBox(Dict.Str("GETA_03") & vbCrLf & "Errnum: GETA_05", 16, Dict.Str("Viga")) 'VIGA: andmebaasi pole, konffaili negatiivne
             End If
-            Application.Exit()
+            End
         End If
 
 
@@ -1206,7 +1206,7 @@ Public Class Form1
             aACC_CONN.Close()
         Catch err As Exception
             MsgBox(Dict.Str("GETA_06") & vbCrLf & "Errnum: GETA_06", 16, Dict.Str("Viga"))
-            Application.Exit()
+            End
         Finally
             If Not aACC_CONN.State = ConnectionState.Closed Then
                 aACC_CONN.Close()
@@ -1222,7 +1222,7 @@ Public Class Form1
             Next
             If Object.Equals(LitsentsiNimi, "") Then
                 MsgBox(Dict.Str("GETA_07"), 16, Dict.Str("LITSENSEERIMATA PROGRAMM"))
-                Application.Exit()
+                End
             Else
                 Me.Text = (Dict.Str("Liiklustestid: ")) & " " & LitsentsiNimi
             End If
