@@ -458,7 +458,7 @@ Public Class Dictionary
 
         set_str("Piletit pole valitud on testi täitmiseks sisestatud aeg alla ühe minuti", "est", "Piletit pole valitud on testi täitmiseks sisestatud aeg alla ühe minuti.")
         set_str("Piletit pole valitud on testi täitmiseks sisestatud aeg alla ühe minuti", "eng", "There is not ticket selected or time for completion is under one minute.")
-        set_str("Piletit pole valitud või testi täitmiseks sisestatud aeg alla ühe minuti", "rus", "Билет не выбран или введенное время выполнения теста менее одной минуты.")
+        set_str("Piletit pole valitud on testi täitmiseks sisestatud aeg alla ühe minuti", "rus", "Билет не выбран или введенное время выполнения теста менее одной минуты.")
 
 
         set_str("Põhimenüü", "est", "Põhimenüü")

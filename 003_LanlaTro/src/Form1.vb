@@ -16,10 +16,10 @@ Public Class Form1
     ''' <summary>
     ''' ROOT ends with a backslash so that folder and file names can simply be appended.
     ''' </summary>
-    Public ROOT As String = Application.StartupPath & "\"
-    Public ROOT_DB As String = ROOT & "Andmed\"
-    Public ROOT_PIX As String = ROOT & "Pildid\"
-    Public ROOT_BIN As String = ROOT & "Bin\"
+    Public ROOT As String = Application.StartupPath & "/"
+    Public ROOT_DB As String = ROOT & "Andmed/"
+    Public ROOT_PIX As String = ROOT & "Pildid/"
+    Public ROOT_BIN As String = ROOT & "Bin/"
     Public JETACCESS As String = "provider=Microsoft.Jet.OLEDB.4.0;data source=" & ROOT_DB & "andmed.mdb;Jet OLEDB:Database Password=<DB_PASSWORD>;"
     Public Testiinfo As New Testiinfo
     Public Kysimused As New Kysimused
@@ -106,7 +106,7 @@ Public Class Form1
             MenuItem1.Enabled = False ' Peamenüüsse ei tohi lubada naasmist
             MenuItem2.Enabled = True ' Testi lõpetamine võimalik
             ' Testi tulemused
-            If Me.Testiinfo.TI_Isiku_nimi.ToString <> Dict.str("anonüümne vastaja") Then
+            If Me.Testiinfo.TI_Testi_tyyp = "1" Then
                 Try
                     Accessing.Open()
                     ' On an empty table MAX(Id)+1 returns NULL. Assigning it to the Integer throws
@@ -158,7 +158,7 @@ Public Class Form1
             VALITUD_KYSIMUS = 0
             Vaheta_Testi_Kysimust()
         Else
-            MsgBox(Dict.str("STRT_02"), MsgBoxStyle.Critical, Dict.str("Viga"))
+            MsgBox(Dict.str("STRT_03"), MsgBoxStyle.Critical, Dict.str("Viga"))
             Application.Exit()
         End If
     End Sub
@@ -333,7 +333,7 @@ Public Class Form1
                 n1 += 1 ' jargmise arrayelemendi counter
             Next
             If Ansgrp.Count = 0 Then
-                MsgBox(Dict.str("Küsimiste nimekirjas pole ühtegi küsimust!") & vbCrLf & "Errnum: RNDQ_06", MsgBoxStyle.Information, Dict.str("Viga"))
+                MsgBox(Dict.str("Küsimuste nimekirjas pole ühtegi küsimust!") & vbCrLf & "Errnum: RNDQ_06", MsgBoxStyle.Information, Dict.str("Viga"))
                 Exit Sub
             End If
             ' Valitud küsimuste jaoks luuakse SQL WHERE IN tingimus
@@ -1017,11 +1017,11 @@ Public Class Form1
                         If ConfParam.Length = 2 Then
                             bConf = True
                             If ConfParam(0).ToString.Trim = DBPath Then
-                                Db_Location = ConfParam(1).ToString.Trim & "\"
+                                Db_Location = ConfParam(1).ToString.Trim & "/"
                                 NO_DB_PATH = True
                             End If
                             If ConfParam(0).ToString.Trim = PixPath Then
-                                Pix_Location = ConfParam(1).ToString.Trim & "\"
+                                Pix_Location = ConfParam(1).ToString.Trim & "/"
                                 NO_PIX_PATH = True
                             End If
                         End If
@@ -1042,7 +1042,7 @@ Public Class Form1
         ROOT_PIX = Pix_Location
         If Directory.Exists(Db_Location) = True Then
             If File.Exists(Db_Location & WorkFile) = True Then
-                JETACCESS = "provider=Microsoft.Jet.OLEDB.4.0;data source=" & Db_Location & "\" & WorkFile & ";Jet OLEDB:Database Password=<DB_PASSWORD>;"
+                JETACCESS = "provider=Microsoft.Jet.OLEDB.4.0;data source=" & Db_Location & "/" & WorkFile & ";Jet OLEDB:Database Password=<DB_PASSWORD>;"
             Else
                 If bConf = True Then MsgBox(Dict.str("GETA_02") & vbCrLf & "Errnum: GETA_02", MsgBoxStyle.Critical, Dict.str("Viga")) _
                                     Else MsgBox(Dict.str("GETA_03") & vbCrLf & "Errnum: GETA_03", MsgBoxStyle.Critical, Dict.str("Viga"))
@@ -1109,6 +1109,15 @@ Public Class Form1
         StatusBarPanel2.Text = ""
         TextBox1.Text = ""
         Osuti.Width = 1
+        ' A review cleared Panel3 and hid Button1, and left the wrong-answer list in the results
+        ' form: Button2 and Button1 come back, the review buttons go, and a fresh results form
+        ' shows the next examinee's totals.
+        Panel3.Controls.Add(Button2)
+        Button1.Visible = True
+        Loetelusse.Dispose()
+        Edasi.Dispose()
+        Tagasi.Dispose()
+        F_Testitulemused = New Testitulemused(Me)
         ' The form starts over: state is cleared and the identity dialog is shown again.
         GOGOGO()
     End Sub

@@ -407,7 +407,7 @@ Public Class IDTuvastus
         Elk_LIPP_Rus.Name = "Lipp_rus"
         Elk_LIPP_Rus.Size = New System.Drawing.Size(29, 20)
         ELK_pildi_nimi = MyParent.ROOT_BIN & "rus.gif"
-        If System.IO.File.Exists(MyParent.ROOT & "\Bin\rus.gif") Then
+        If System.IO.File.Exists(MyParent.ROOT_BIN & "rus.gif") Then
             myImage = New Drawing.Bitmap(ELK_pildi_nimi)
             Elk_LIPP_Rus.Image = myImage
         End If
@@ -836,7 +836,7 @@ Public Class IDTuvastus
             Try
                 Kysimusi = Kysse.Text.Trim
             Catch ex As Exception
-                MsgBox(MyParent.Dict.str("Küsimuste limiit ei ole arv!"), MsgBoxStyle.Information, MyParent.Dict.str("Viga"))
+                MsgBox(MyParent.Dict.str("Küsimuste limiit ei ole arv"), MsgBoxStyle.Information, MyParent.Dict.str("Viga"))
                 Exit Sub
             End Try
             ' The question count must lie between 1 and the number of questions available for the

@@ -24,14 +24,14 @@ Public Class Testitulemused
     Dim MyImage As Bitmap
 
     ''' <summary>
-    ''' Hides this form and starts a new round only after the user confirms with Yes.
+    ''' Closes this form and starts a new round only after the user confirms with Yes.
     ''' </summary>
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim i As MsgBoxResult
 
         i = MsgBox(MyParent.Dict.str("Kas soovid testi lõpetada?"), MsgBoxStyle.YesNo, MyParent.Dict.str("Otsusta"))
         If i = MsgBoxResult.Yes Then
-            Me.Hide()
+            Me.Close()
             MyParent.Uueleringile()
         End If
     End Sub
@@ -204,7 +204,7 @@ Public Class Testitulemused
 
         ' If no row is selected, or the Tag fails to parse, J stays 0 and the review starts at the
         ' first question.
-        Me.Hide()
+        Me.Close()
         MyParent.ALUSTA_Valesti(J)
     End Sub
 
@@ -215,7 +215,7 @@ Public Class Testitulemused
         'kas kasutaja tahab ikka lõpetada
         i = MsgBox(MyParent.Dict.str("Kas soovid programmi töö lõpetada?"), MsgBoxStyle.OkCancel, MyParent.Dict.str("Otsusta"))
         If i = MsgBoxResult.Ok Then
-            Me.Hide()
+            Me.Close()
             MyParent.Uueleringile()
         End If
     End Sub

@@ -442,7 +442,7 @@ Public Class Dictionary
 
         Call Me.set_str("Piletit pole valitud on testi täitmiseks sisestatud aeg alla ühe minuti", "est", "Piletit pole valitud on testi täitmiseks sisestatud aeg alla ühe minuti.")
         Call Me.set_str("Piletit pole valitud on testi täitmiseks sisestatud aeg alla ühe minuti", "eng", "There is not ticket selected or time for completion is under one minute.")
-        Call Me.set_str("Piletit pole valitud või testi täitmiseks sisestatud aeg alla ühe minuti", "rus", "Билет не выбран или введенное время выполнения теста менее одной минуты.")
+        Call Me.set_str("Piletit pole valitud on testi täitmiseks sisestatud aeg alla ühe minuti", "rus", "Билет не выбран или введенное время выполнения теста менее одной минуты.")
 
         Call Me.set_str("Põhimenüü", "est", "Põhimenüü")
         Call Me.set_str("Põhimenüü", "eng", "Main menu")

@@ -18,10 +18,10 @@ Public Class Form1
     Public VALITUD_KYSIMUS As String = "0"
     Public OIGED_VASTUSED As String = ""
     Public PILET_LOODUD As Boolean = False
-    Public ROOT = Application.StartupPath & "\"
-    Public ROOT_DB = ROOT & "Andmed\"
-    Public ROOT_PIX = ROOT & "Pildid\"
-    Public ROOT_BIN = ROOT & "Bin\"
+    Public ROOT = Application.StartupPath & "/"
+    Public ROOT_DB = ROOT & "Andmed/"
+    Public ROOT_PIX = ROOT & "Pildid/"
+    Public ROOT_BIN = ROOT & "Bin/"
     ''' <summary>
     ''' Default connection; Get_ACCESS rebuilds it from the configured folder.
     ''' </summary>
@@ -116,8 +116,8 @@ Public Class Form1
             Me.MenuItem1.Enabled = False
             Me.MenuItem2.Enabled = True
 
-            ' An anonymous candidate gets no row in Tulemused.
-            If Not Object.Equals(Testiinfo.TI_Isiku_nimi.ToString, Dict.Str("anonüümne vastaja")) Then
+            ' A practice run (type "0") gets no row in Tulemused.
+            If Testiinfo.TI_Testi_tyyp = "1" Then
                 'SISSEKANNAANDMEBAASI====================
                 Try
                     ACC_CONN.Open()
@@ -180,7 +180,7 @@ Public Class Form1
             VALITUD_KYSIMUS = 0
             Vaheta_Testi_Kysimust()
         Else
-            MsgBox(Dict.Str("STRT_02"), 16, Dict.Str("Viga"))
+            MsgBox(Dict.Str("STRT_03"), 16, Dict.Str("Viga"))
             Application.Exit()
         End If
 
@@ -384,7 +384,7 @@ Public Class Form1
             Next
 
             If KY_ArrGKysimus.Count = 0 Then
-                MsgBox(Dict.Str("Küsimiste nimekirjas pole ühtegi küsimust!") & vbCrLf & "Errnum: RNDQ_06", 64, Dict.Str("Viga"))
+                MsgBox(Dict.Str("Küsimuste nimekirjas pole ühtegi küsimust!") & vbCrLf & "Errnum: RNDQ_06", 64, Dict.Str("Viga"))
                 Exit Sub
             End If
 
@@ -1145,12 +1145,12 @@ Public Class Form1
                             If arr_ReadLine.Length = 2 Then
                                 is_conf_file = True
                                 If Object.Equals(arr_ReadLine(0).ToString.Trim, SETING_DBP) Then
-                                    DPATH_BOLD = arr_ReadLine(1).ToString.Trim & "\"
+                                    DPATH_BOLD = arr_ReadLine(1).ToString.Trim & "/"
                                     gotDBP = True
                                 End If
 
                                 If Object.Equals(arr_ReadLine(0).ToString.Trim, SETING_PICSP) Then
-                                    PICSPATH = arr_ReadLine(1).ToString.Trim & "\"
+                                    PICSPATH = arr_ReadLine(1).ToString.Trim & "/"
                                     gotpicsp = True
                                 End If
                             End If
@@ -1178,7 +1178,7 @@ Public Class Form1
 
         If IO.Directory.Exists(DPATH_BOLD) Then
             If IO.File.Exists(DPATH_BOLD & nname) Then
-                JETACCESS = "provider=Microsoft.Jet.OLEDB.4.0;data source=" & DPATH_BOLD & "\" & nname & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
+                JETACCESS = "provider=Microsoft.Jet.OLEDB.4.0;data source=" & DPATH_BOLD & "/" & nname & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
             Else
                 If is_conf_file Then
                     MsgBox(Dict.Str("GETA_02") & vbCrLf & "Errnum: GETA_02", 16, Dict.Str("Viga")) 'VIGA: andmebaasi pole, conffaili positiivne

@@ -233,10 +233,9 @@ Public Class IDTuvastus
 
     Private Sub Isikukood_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Isikukood.TextChanged
         ' Reassigning Text raises TextChanged again, and that second pass sees exactly 11
-        ' characters. This handler only ever enables P2ristest. A new P2ristest created by
-        ' Loo_IDTuvastus starts disabled again.
+        ' characters. P2ristest is enabled exactly while the code has 11 characters.
         If Len(Isikukood.Text) > 11 Then Isikukood.Text = Isikukood.Text.Substring(0, 11)
-        If Len(Isikukood.Text) = 11 Then P2ristest.Enabled = True
+        P2ristest.Enabled = (Len(Isikukood.Text) = 11)
     End Sub
 
     Private Sub Isikunimi_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Isikunimi.TextChanged
@@ -417,7 +416,7 @@ Public Class IDTuvastus
         PILT_rus.Name = "Lipp_rus"
         PILT_rus.Size = New System.Drawing.Size(29, 20)
         ImageFail = MyParent.ROOT_BIN & "rus.gif"
-        If File.Exists(MyParent.ROOT & "\Bin\rus.gif") Then
+        If File.Exists(MyParent.ROOT_BIN & "rus.gif") Then
             MyImage = New Bitmap(ImageFail)
             PILT_rus.image = MyImage
         End If
@@ -875,7 +874,7 @@ Public Class IDTuvastus
         Try
             Sisest_2 = Kysse.Text.Trim
         Catch ex As Exception
-            MsgBox(MyParent.Dict.get_str("Küsimuste limiit ei ole arv!"), MsgBoxStyle.Information, MyParent.Dict.get_str("Viga"))
+            MsgBox(MyParent.Dict.get_str("Küsimuste limiit ei ole arv"), MsgBoxStyle.Information, MyParent.Dict.get_str("Viga"))
             Exit Sub
         End Try
         ' The upper bound is the question count of the chosen ticket. For example, with 20

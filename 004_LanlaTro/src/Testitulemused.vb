@@ -21,7 +21,7 @@ Public Class Testitulemused
         Dim vast As MsgBoxResult
         vast = MsgBox(MyParent.Dict.str("Kas soovid testi lõpetada?"), MsgBoxStyle.YesNo, MyParent.Dict.str("Otsusta"))
         If vast = MsgBoxResult.Yes Then
-            Me.Hide()
+            Me.Close()
             MyParent.Uueleringile()
         End If
     End Sub
@@ -177,7 +177,7 @@ Public Class Testitulemused
                 Next
             End If
         Next
-        Me.Hide()
+        Me.Close()
         MyParent.ALUSTA_Valesti(cou)
     End Sub
 
