@@ -47,13 +47,15 @@ Public Module Ui
 
     ''' <summary>
     ''' While it lives, every message box that opens is recorded and answered with its first button
-    ''' (OK), or with Button; a save dialog is answered with SaveAs.
+    ''' (OK), or with Button; a save dialog is answered with SaveAs. Steps run one by one from the
+    ''' timer, also inside modal dialogs; a step that returns False is tried again on the next tick.
     ''' </summary>
     Public Class Answers
         Implements IDisposable
         Public ReadOnly Texts As New List(Of String)
         Public Button As Integer = 0
         Public SaveAs As String
+        Public ReadOnly Steps As New List(Of Func(Of Boolean))
         Private ReadOnly Clock As New Timer With {.Interval = 50}
 
         Public Sub New()
@@ -72,6 +74,11 @@ Public Module Ui
                     All(Open).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
                 End If
             Next
+            If Steps.Count > 0 Then
+                Dim NextStep As Func(Of Boolean) = Steps(0)
+                Steps.RemoveAt(0)
+                If Not NextStep() Then Steps.Insert(0, NextStep)
+            End If
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -93,6 +100,11 @@ Public Module Ui
         Assert.True(Hit IsNot Nothing, "no control reads """ & text & """")
         Return Hit
     End Function
+
+    ''' A user's click on a check box: under Mono only a click raises CheckStateChanged.
+    Public Sub Tick(ByVal box As CheckBox)
+        GetType(CheckBox).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {EventArgs.Empty})
+    End Sub
 
     Public Sub Click(ByVal parent As Control, ByVal text As String)
         CType(Find(parent, text), Button).PerformClick()
