@@ -339,6 +339,40 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
         Assert.True(Form.F_Testitulemused.Visible)
     End Sub
 
+    ' "Testi lõpp" and the list's "Lõpp" ask first. Their OK leads 003 into the next round, whose
+    ' GOGOGO checks the licence again: a test can't go there. 004's "Lõpp" ends the program.
+    <Fact>
+    Public Sub EndButtonsAskFirst()
+        StartExam(False)
+        Dim Asked As New List(Of String)
+        Using Answer As New Answers
+            ' A timer does not tick again inside its own Tick: the step answers with a timer of its own.
+            Answer.Steps.Add(Function()
+                                 If Not Form.F_Testitulemused.Visible Then Return False
+                                 Using Inner As New Answers With {.Button = 1}
+                                     Click(Form.F_Testitulemused, T("Testi lõpp"))
+                                     Click(Form.F_Testitulemused, T("Ebaõiged vastused"))
+                                     Click(Form.F_Testitulemused, T("Lõpp"))
+#If V004 Then
+                                     Inner.Button = 0
+                                     Click(Form.F_Testitulemused, T("Lõpp"))
+#Else
+                                     Form.F_Testitulemused.Close()
+#End If
+                                     Asked.AddRange(Inner.Texts)
+                                 End Using
+                                 Return True
+                             End Function)
+            Form.Button2.PerformClick()
+        End Using
+        Assert.Equal({"Kas soovid testi lõpetada?", "Kas soovid programmi töö lõpetada?"}, Asked.Take(2))
+#If V004 Then
+        Assert.True(Form.IsDisposed)
+#Else
+        Assert.False(Form.IsDisposed)
+#End If
+    End Sub
+
     <Fact>
     Public Sub TheShippedDatabaseEndsTheStartWithGeta07()
         Dim Shipped As String = MakeDb("")
