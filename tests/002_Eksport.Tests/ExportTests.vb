@@ -23,8 +23,8 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,2);"
         Return Form
     End Function
 
-    Private Shared Function Unlocked(Optional ByVal lang As String = "est", Optional ByVal licence As String = Key) As Form1
-        Dim Form As Form1 = Start(MakeDb(String.Format(Rows, lang, licence)))
+    Private Shared Function Unlocked(Optional ByVal dir As String = Nothing) As Form1
+        Dim Form As Form1 = Start(If(dir, MakeDb(String.Format(Rows, "est", Key))))
         Form.TextBox2.Text = "admin"
         Form.Button2.PerformClick()
         Return Form
@@ -84,9 +84,7 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,2);"
     Public Sub ExportsTheQuestionsOfOneLanguage()
         Dim Dir As String = MakeDb(String.Format(Rows, "est", Key))
         IO.File.WriteAllBytes(Dir & "Pildid/p1.png", {1, 2, 3})
-        Dim Form As Form1 = Start(Dir)
-        Form.TextBox2.Text = "admin"
-        Form.Button2.PerformClick()
+        Dim Form As Form1 = Unlocked(Dir)
         Dim Pack As XmlDocument = Export(Form, "est")
         Assert.Equal("Melronex Data Pack [Liiklustestid 1.0]", Pack.SelectSingleNode("comment()").Value)
         Assert.Equal(24, Pack.SelectSingleNode("/Melronex_Data_Pack/litsents").InnerText.Length)
