@@ -159,7 +159,7 @@ Public Class Form1
             Vaheta_Testi_Kysimust()
         Else
             MsgBox(Dict.str("STRT_03"), MsgBoxStyle.Critical, Dict.str("Viga"))
-            Application.Exit()
+            End
         End If
     End Sub
 #End Region
@@ -805,7 +805,7 @@ Public Class Form1
         Me.Controls.Add(Tagasi)
     End Sub
     Private Sub Valesti_Tagasiloetelusse(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        F_Testitulemused.Show()
+        F_Testitulemused.ShowDialog()
     End Sub
     Private Sub Valesti_Edasi(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim counter As Integer
@@ -1110,9 +1110,9 @@ Public Class Form1
         TextBox1.Text = ""
         Osuti.Width = 1
         ' A review cleared Panel3 and hid Button1, and left the wrong-answer list in the results
-        ' form: Button2 and Button1 come back, the review buttons go, and a fresh results form
-        ' shows the next examinee's totals.
-        Panel3.Controls.Add(Button2)
+        ' form: Label3, Button2 and Button1 come back, the review buttons go, and a fresh results
+        ' form shows the next examinee's totals.
+        Panel3.Controls.AddRange({Button2, Label3})
         Button1.Visible = True
         Loetelusse.Dispose()
         Edasi.Dispose()

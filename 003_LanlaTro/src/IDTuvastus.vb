@@ -476,8 +476,6 @@ Public Class IDTuvastus
         Me.Panel1.Controls.Add(Tagasi)
         Me.Panel1.Controls.Add(ELK_Groupbox)
         Me.Panel1.Controls.Add(ELK_pilt)
-        AddHandler Edasi.Click, AddressOf Alusta_testivalikut
-        AddHandler Tagasi.Click, AddressOf Tagasi_IDTuvastusse
         AddHandler ELK_Groupbox_RB1.Click, AddressOf Keelevahetus_RBClick
         AddHandler ELK_Groupbox_RB2.Click, AddressOf Keelevahetus_RBClick
         AddHandler ELK_Groupbox_RB3.Click, AddressOf Keelevahetus_RBClick
@@ -724,7 +722,7 @@ Public Class IDTuvastus
             ' With no tickets for the current language there is nothing to build a test from, so
             ' the program is ended after the message.
             MsgBox(MyParent.Dict.str("Andmebaasis pole ühtegi küsimuste piletit sellele keelele, seega ei saa millegi järgi testi teha!" & vbNewLine & "Programmi töö lõpetatakse!"), MsgBoxStyle.Information, MyParent.Dict.str("Viga"))
-            System.Windows.Forms.Application.Exit()
+            End
         End If
     End Sub
     ''' <summary>
@@ -774,7 +772,7 @@ Public Class IDTuvastus
         Dim Vastus As MsgBoxResult
         Vastus = MsgBox(MyParent.Dict.str("Kas soovid programmi töö lõpetada?"), MsgBoxStyle.OkCancel, MyParent.Dict.str("Otsusta"))
         If Vastus = MsgBoxResult.Ok Then
-            System.Windows.Forms.Application.Exit()
+            End
         Else
 
         End If

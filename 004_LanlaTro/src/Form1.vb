@@ -181,7 +181,7 @@ Public Class Form1
             Vaheta_Testi_Kysimust()
         Else
             MsgBox(Dict.Str("STRT_03"), 16, Dict.Str("Viga"))
-            Application.Exit()
+            End
         End If
 
     End Sub
@@ -852,7 +852,7 @@ Public Class Form1
             F_Testitulemused.TextBox5.Text = (Testiinfo.TI_Kasutatud_minuteid.ToString) & ("m. " & (Testiinfo.TI_Kasutatud_sekundeid.ToString)) & "s."
             F_Testitulemused.TextBox6.Text = Oige_Vastatud.ToString
 
-            ' Shown modally here; the review buttons later reopen it with Show.
+            ' Shown modally here; the review's Loetelusse reopens it the same way.
             F_Testitulemused.ShowDialog()
             F_Testitulemused.Focus()
         End If
@@ -928,7 +928,7 @@ Public Class Form1
         Me.Controls.Add(Tagasi)
     End Sub
     Private Sub Valesti_Tagasiloetelusse(ByVal sender As Object, ByVal e As System.EventArgs)
-        F_Testitulemused.Show()
+        F_Testitulemused.ShowDialog()
     End Sub
     Private Sub Valesti_Edasi(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim valitud_indeks_ARRAY, massiivi_pituus As Integer

@@ -753,7 +753,7 @@ Public Class IDTuvastus
             'andmebaas viga !
             MsgBox(MyParent.Dict.get_str("Andmebaasis pole ühtegi küsimuste piletit sellele keelele, seega ei saa millegi järgi testi teha!" + vbNewLine + "Programmi töö lõpetatakse!"), _
             MsgBoxStyle.Information, MyParent.Dict.get_str("Viga"))
-            Application.Exit()
+            End
         End If
     End Sub
 
@@ -811,7 +811,7 @@ Public Class IDTuvastus
         'Küsimus katkestamise kohta
         Vastus = MsgBox(MyParent.Dict.get_str("Kas soovid programmi töö lõpetada?"), MsgBoxStyle.OkCancel, MyParent.Dict.get_str("Otsusta"))
         ' OK ends the whole application, not just this dialog.
-        If Vastus = MsgBoxResult.Ok Then Application.Exit()
+        If Vastus = MsgBoxResult.Ok Then End
     End Sub
 
     Private Sub Loe_andmed_IDKaarilt(ByVal sender As Object, ByVal e As System.EventArgs) Handles Loe_IDkaarti.Click

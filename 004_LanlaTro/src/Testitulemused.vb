@@ -186,10 +186,10 @@ Public Class Testitulemused
         Dim vast As MsgBoxResult
         vast = MsgBox(MyParent.Dict.str("Kas soovid programmi töö lõpetada?"), MsgBoxStyle.OkCancel, MyParent.Dict.str("Otsusta"))
         If vast = MsgBoxResult.Ok Then
-            ' This form closes first, then the parent, then the application exits.
+            ' This form closes first, then the parent, then the program ends.
             Me.Close()
             MyParent.Close()
-            Application.Exit()
+            End
         End If
 
     End Sub

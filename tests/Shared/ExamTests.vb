@@ -7,7 +7,11 @@ Imports LanlaTro
 Public Class ExamTests
     Class Exam
         Inherits Form1
+        Public FirstRound As IDTuvastus
+        ' Run as its own process, the form shows the dialog modally here, as GOGOGO does after
+        ' the licence check.
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+            If FirstRound IsNot Nothing Then FirstRound.ShowDialog()
         End Sub
     End Class
 
@@ -24,7 +28,7 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
     Private Form As Exam
     Private Dialog As IDTuvastus
 
-    Private Sub Open()
+    Private Sub Open(Optional ByVal asProgram As Boolean = False)
         Using Picture As New Bitmap(4, 4)
             Picture.Save(Dir & "Pildid/p1.png", Imaging.ImageFormat.Png)
         End Using
@@ -33,10 +37,68 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
         Form.ROOT_DB = Dir & "Andmed/"
         Form.ROOT_PIX = Dir & "Pildid/"
         Form.JETACCESS = "provider=Microsoft.Jet.OLEDB.4.0;data source=" & Dir & "Andmed/andmed.mdb;"
-        Form.Show()
         Dialog = New IDTuvastus(Form)
+        If asProgram Then
+            Form.FirstRound = Dialog
+            Application.Run(Form)
+            Return
+        End If
+        Form.Show()
         Dialog.Show()
         Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' Run by Ends as its own process: Form1 starts as the program starts it, and the public Sub
+    ''' named by args(0) drives the first round from a timer, its message boxes answered with OK.
+    ''' Returns 3 when the program did not end itself.
+    ''' </summary>
+    Public Shared Function Main(ByVal args() As String) As Integer
+        Console.OutputEncoding = System.Text.Encoding.UTF8
+        Dim Test As New ExamTests
+        Using Answer As New Answers
+            Answer.Steps.Add(Function()
+                                 Using Inner As New Answers
+                                     CallByName(Test, args(0), CallType.Method, Inner)
+                                 End Using
+                                 Return True
+                             End Function)
+            Test.Open(True)
+        End Using
+        Return 3
+    End Function
+
+    ''' Runs the steps named steps as their own process; asserts that the program ends by itself,
+    ''' with no exception, and returns the texts of its message boxes.
+    Private Function Ends(ByVal steps As String) As String
+        ' The runner loads a shadow copy; the exe is started where it was built, beside its references.
+        Dim Start As New ProcessStartInfo("mono", """" & New Uri(GetType(ExamTests).Assembly.CodeBase).LocalPath & """ " & steps) With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .StandardOutputEncoding = System.Text.Encoding.UTF8}
+        Using Program As Process = Process.Start(Start)
+            Dim Output As Threading.Tasks.Task(Of String) = Program.StandardOutput.ReadToEndAsync
+            Dim Errors As Threading.Tasks.Task(Of String) = Program.StandardError.ReadToEndAsync
+            Dim Ended As Boolean = Program.WaitForExit(60000)
+            If Not Ended Then Program.Kill()
+            Assert.True(Ended, steps & ": the program is still running")
+            Assert.DoesNotContain("Exception", Errors.Result)
+            Assert.Equal(0, Program.ExitCode)
+            Return Output.Result
+        End Using
+    End Function
+
+    Public Sub QuitOnOk(ByVal answer As Answers)
+        Click(Dialog, T("Loobu"))
+    End Sub
+
+    Public Sub NoTickets(ByVal answer As Answers)
+        ToTicketStep(False, "rus")
+    End Sub
+
+    ''' A second start whose ticket builds nothing, while the first round's questions are held.
+    Public Sub Strt03(ByVal answer As Answers)
+        StartExam(False)
+        Form.Tulem.Tulemus_Pileti_Id = 0
+        Form.ALUSTA_TESTI()
     End Sub
 
     Private Function T(ByVal key As String, ByVal ParamArray args() As String) As String
@@ -61,7 +123,8 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
     ''' Opens the dialog and goes through identification (named or practice) and the language step
     ''' to the ticket step.
     Private Sub ToTicketStep(ByVal named As Boolean, Optional ByVal lang As String = "est")
-        Open()
+        ' A run as its own process has opened them already.
+        If Form Is Nothing Then Open()
         If named Then
             Keypad("38001010001")
             Box("Isikunimi").Text = "Mari Maasikas"
@@ -162,11 +225,7 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
             Assert.Equal({T("Kas soovid programmi töö lõpetada?")}, Answer.Texts)
         End Using
         Assert.True(Dialog.Visible)
-        Using Answer As New Answers
-            Click(Dialog, T("Loobu"))
-        End Using
-        Assert.True(Dialog.IsDisposed)
-        Assert.True(Form.IsDisposed)
+        Assert.Contains(T("Kas soovid programmi töö lõpetada?"), Ends("QuitOnOk"))
     End Sub
 
     <Fact>
@@ -191,6 +250,8 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
     Public Sub TicketStepFillsLimitsAndChecksThem()
         ToTicketStep(True)
         Assert.Equal({"B (" & T("kuni {0} küsimust", "3") & ")"}, Ticket().Items.Cast(Of String))
+        ' Each ticket is read in once: there is no second entry.
+        Assert.Null(Form.Testiinfo(1).Nimi)
         Dim Count As TextBox = Box("Kysse")
         Dim Minutes As TextBox = Box("Kell")
         Assert.Equal("3", Count.Text)
@@ -212,12 +273,14 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
 
     <Fact>
     Public Sub ALanguageWithoutTicketsEndsTheProgram()
-        Using Answer As New Answers
-            ToTicketStep(False, "rus")
-            Assert.Single(Answer.Texts)
-            Assert.DoesNotContain("{Puuduv väljend}", Answer.Texts(0))
-        End Using
-        Assert.True(Form.IsDisposed)
+        Dim Texts As String = Ends("NoTickets")
+        Assert.Contains("Работа программы будет завершена!", Texts)
+        Assert.DoesNotContain("{Puuduv väljend}", Texts)
+    End Sub
+
+    <Fact>
+    Public Sub AStartWithoutATicketEndsTheProgram()
+        Assert.Contains(New Dictionary().str("STRT_03"), Ends("Strt03"))
     End Sub
 
     <Fact>
@@ -316,11 +379,8 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
             Answer.Steps.Add(Function()
                                  If Not Form.F_Testitulemused.Visible Then Return False
                                  Click(Form.F_Testitulemused, T("Ebaõiged vastused"))
-                                 Dim List As ListView = All(Form.F_Testitulemused).OfType(Of ListView).Single
                                  Marks.AddRange(List.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text))
-                                 List.Items(Marks.IndexOf("Vale")).Selected = True
-                                 Click(Form.F_Testitulemused, T("Vastus"))
-                                 Return True
+                                 Return ReviewAWrongAnswer()
                              End Function)
             Form.Button2.PerformClick()
         End Using
@@ -335,12 +395,38 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
         Assert.Equal({"Kolmas?", "Kumb on õige?"}, {First, Second}.OrderBy(Function(q) q))
         Click(Form, T("<== Eelmine"))
         Assert.Equal(First, Form.Label4.Text.Trim)
-        Click(Form, T("Loetelusse"))
-        Assert.True(Form.F_Testitulemused.Visible)
+        ' The list opens again after every review: list, review, list, review, list.
+        Dim Reopened As Integer = 0
+        For Round As Integer = 1 To 2
+            Using Answer As New Answers
+                Answer.Steps.Add(Function()
+                                     If Not Form.F_Testitulemused.Visible Then Return False
+                                     Reopened += 1
+                                     If Round = 1 Then Return ReviewAWrongAnswer()
+                                     Form.F_Testitulemused.Close()
+                                     Return True
+                                 End Function)
+                Click(Form, T("Loetelusse"))
+            End Using
+        Next
+        Assert.Equal(2, Reopened)
+        Assert.Equal(First, Form.Label4.Text.Trim)
     End Sub
 
-    ' "Testi lõpp" and the list's "Lõpp" ask first. Their OK leads 003 into the next round, whose
-    ' GOGOGO checks the licence again: a test can't go there. 004's "Lõpp" ends the program.
+    Private Function List() As ListView
+        Return All(Form.F_Testitulemused).OfType(Of ListView).Single
+    End Function
+
+    ''' A step on the results form's list: reviews the first wrongly answered question.
+    Private Function ReviewAWrongAnswer() As Boolean
+        List.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = "Vale").Selected = True
+        Click(Form.F_Testitulemused, T("Vastus"))
+        Return True
+    End Function
+
+    ' "Testi lõpp" and the list's "Lõpp" ask first. On a list reopened after a review, OK on "Lõpp"
+    ' ends 004; 003 starts the next round, whose GOGOGO checks the licence again and ends the
+    ' program on the test database's empty licence.
     <Fact>
     Public Sub EndButtonsAskFirst()
         StartExam(False)
@@ -353,24 +439,45 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
                                      Click(Form.F_Testitulemused, T("Testi lõpp"))
                                      Click(Form.F_Testitulemused, T("Ebaõiged vastused"))
                                      Click(Form.F_Testitulemused, T("Lõpp"))
-#If V004 Then
-                                     Inner.Button = 0
-                                     Click(Form.F_Testitulemused, T("Lõpp"))
-#Else
                                      Form.F_Testitulemused.Close()
-#End If
                                      Asked.AddRange(Inner.Texts)
                                  End Using
                                  Return True
                              End Function)
             Form.Button2.PerformClick()
         End Using
-        Assert.Equal({"Kas soovid testi lõpetada?", "Kas soovid programmi töö lõpetada?"}, Asked.Take(2))
-#If V004 Then
-        Assert.True(Form.IsDisposed)
-#Else
+        Assert.Equal({"Kas soovid testi lõpetada?", "Kas soovid programmi töö lõpetada?"}, Asked)
         Assert.False(Form.IsDisposed)
+        Dim Texts As String = Ends("EndFromAReopenedList")
+        Assert.Contains(T("Kas soovid programmi töö lõpetada?"), Texts)
+#If V003 Then
+        Assert.Contains(T("GETA_07"), Texts)
+        Assert.Contains("Heading: True", Texts)
 #End If
+    End Sub
+
+    Public Sub EndFromAReopenedList(ByVal answer As Answers)
+        StartExam(False)
+        answer.Steps.Add(Function()
+                             If Not Form.F_Testitulemused.Visible Then Return False
+                             Click(Form.F_Testitulemused, T("Ebaõiged vastused"))
+                             Return ReviewAWrongAnswer()
+                         End Function)
+        answer.Steps.Add(Function()
+                             If Not Form.F_Testitulemused.Visible Then Return False
+                             Using Inner As New Answers
+                                 ' Once the second message shows: has the exam screen its heading?
+                                 Inner.Steps.Add(Function()
+                                                     If Inner.Texts.Count < 2 Then Return False
+                                                     Console.WriteLine("Heading: " & Form.Panel3.Controls.Contains(Form.Label3))
+                                                     Return True
+                                                 End Function)
+                                 Click(Form.F_Testitulemused, T("Lõpp"))
+                             End Using
+                             Return True
+                         End Function)
+        Form.Button2.PerformClick()
+        Click(Form, T("Loetelusse"))
     End Sub
 
     <Fact>

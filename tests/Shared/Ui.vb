@@ -68,6 +68,7 @@ Public Module Ui
                 If Open.GetType.Name = "MessageBoxForm" AndAlso Open.Visible Then
                     Dim Kind As Type = Open.GetType
                     Texts.Add(CStr(Kind.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Open)))
+                    Console.WriteLine(Texts.Last)
                     CType(Kind.GetField("buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Open), Button())(Button).PerformClick()
                 ElseIf Open.GetType.Name = "DialogForm" AndAlso Open.Visible AndAlso SaveAs IsNot Nothing Then
                     All(Open).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown AndAlso c.GetType Is GetType(ComboBox)).Text = SaveAs
