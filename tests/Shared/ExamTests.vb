@@ -374,16 +374,11 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
             IO.File.Copy(Dir & "Pildid/p1.png", Dir & "Bin/" & Mark & ".gif")
         Next
         AnswerRightWrongUntouched()
-        Dim Marks As New List(Of String)
         Using Answer As New Answers
-            Answer.Steps.Add(Function()
-                                 If Not Form.F_Testitulemused.Visible Then Return False
-                                 Click(Form.F_Testitulemused, T("Ebaõiged vastused"))
-                                 Marks.AddRange(List.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text))
-                                 Return ReviewAWrongAnswer()
-                             End Function)
+            Answer.Steps.Add(AddressOf ListAndReview)
             Form.Button2.PerformClick()
         End Using
+        Dim Marks As List(Of String) = List.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text).ToList
         Assert.Equal(1, Marks.Where(Function(m) m = "Õige").Count)
         Assert.Equal(2, Marks.Where(Function(m) m = "Vale").Count)
         Assert.False(Form.F_Testitulemused.Visible)
@@ -415,6 +410,13 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
 
     Private Function List() As ListView
         Return All(Form.F_Testitulemused).OfType(Of ListView).Single
+    End Function
+
+    ''' A step on the results form: opens its list of answers and reviews a wrong one.
+    Private Function ListAndReview() As Boolean
+        If Not Form.F_Testitulemused.Visible Then Return False
+        Click(Form.F_Testitulemused, T("Ebaõiged vastused"))
+        Return ReviewAWrongAnswer()
     End Function
 
     ''' A step on the results form's list: reviews the first wrongly answered question.
@@ -458,11 +460,7 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
 
     Public Sub EndFromAReopenedList(ByVal answer As Answers)
         StartExam(False)
-        answer.Steps.Add(Function()
-                             If Not Form.F_Testitulemused.Visible Then Return False
-                             Click(Form.F_Testitulemused, T("Ebaõiged vastused"))
-                             Return ReviewAWrongAnswer()
-                         End Function)
+        answer.Steps.Add(AddressOf ListAndReview)
         answer.Steps.Add(Function()
                              If Not Form.F_Testitulemused.Visible Then Return False
                              Using Inner As New Answers
