@@ -773,6 +773,10 @@ Public Class Form1
         ' Kysimuse kuvamine
     End Sub
     Private Sub Valesti_edasitagasi()
+        ' The set of review buttons that this review replaces goes first.
+        Loetelusse.Dispose()
+        Edasi.Dispose()
+        Tagasi.Dispose()
         Loetelusse = New Button
         Edasi = New Button
         Tagasi = New Button

@@ -455,19 +455,25 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
 #If V003 Then
         Assert.Contains(T("GETA_07"), Texts)
         Assert.Contains("Heading: True", Texts)
+        Assert.Contains("Review buttons in a review: 3", Texts)
+        Assert.Contains("Review buttons after it: 0", Texts)
 #End If
     End Sub
 
     Public Sub EndFromAReopenedList(ByVal answer As Answers)
         StartExam(False)
+        Dim ReviewButtons = Function() All(Form).Where(Function(c) {"BUT_Loetelusse", "BUT_Edasi", "BUT_Tagasi"}.Contains(TryCast(c.Tag, String))).Count
         answer.Steps.Add(AddressOf ListAndReview)
+        answer.Steps.Add(Function() Form.F_Testitulemused.Visible AndAlso ReviewAWrongAnswer())
         answer.Steps.Add(Function()
                              If Not Form.F_Testitulemused.Visible Then Return False
+                             Console.WriteLine("Review buttons in a review: " & ReviewButtons())
                              Using Inner As New Answers
-                                 ' Once the second message shows: has the exam screen its heading?
+                                 ' Once the second message shows: has the exam screen its heading, and no review buttons?
                                  Inner.Steps.Add(Function()
                                                      If Inner.Texts.Count < 2 Then Return False
                                                      Console.WriteLine("Heading: " & Form.Panel3.Controls.Contains(Form.Label3))
+                                                     Console.WriteLine("Review buttons after it: " & ReviewButtons())
                                                      Return True
                                                  End Function)
                                  Click(Form.F_Testitulemused, T("Lõpp"))
@@ -475,6 +481,8 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
                              Return True
                          End Function)
         Form.Button2.PerformClick()
+        ' The list opens again after each of the two reviews.
+        Click(Form, T("Loetelusse"))
         Click(Form, T("Loetelusse"))
     End Sub
 
