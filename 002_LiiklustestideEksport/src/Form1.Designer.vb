@@ -60,7 +60,7 @@ Partial Class Form1
         '
         'SaveFileDialog1
         '
-        Me.SaveFileDialog1.CheckFileExists = True
+        Me.SaveFileDialog1.CheckFileExists = False
         Me.SaveFileDialog1.CreatePrompt = True
         '
         'GroupBox1

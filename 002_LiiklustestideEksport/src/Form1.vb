@@ -237,11 +237,11 @@ Public Class Form1
                                     .WriteStartElement("vv", Nothing)
 
                                     .WriteStartAttribute("tekst", Nothing)
-                                    .WriteString(dRow.Item("Vastusevariant"))
+                                    .WriteString(dRow.Item("Vastusevariant").ToString)
                                     .WriteEndAttribute()
 
                                     .WriteStartAttribute("ov", Nothing)
-                                    .WriteString(dRow.Item("Oigevale"))
+                                    .WriteString(dRow.Item("Oigevale").ToString)
                                     .WriteEndAttribute()
 
                                     .WriteEndElement()
@@ -307,7 +307,7 @@ Public Class Form1
                                     End If
                                     With mWriter
                                         .WriteStartElement("kid", Nothing)
-                                        .WriteString(dRow.Item("Kysimuse_ID"))
+                                        .WriteString(dRow.Item("Kysimuse_ID").ToString)
                                         .WriteEndElement()
                                     End With
                                 Next
@@ -414,6 +414,8 @@ Public Class Form1
                         End With
 
                     Catch ex As Exception
+                        ' Releases the unfinished file without completing its elements.
+                        If mWriter Is Nothing = False Then mWriter.BaseStream.Close()
                         MsgBox(DICT.get_str("Kahjuks tekkis viga andmebaasiga suhtlemisel!") & vbCrLf & ex.Message, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, DICT.get_str("Viga"))
                     Finally
                         Me.Cursor = Cursors.Default

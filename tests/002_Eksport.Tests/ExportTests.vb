@@ -6,9 +6,9 @@ Public Class ExportTests
     Const Key As String = "DEW3A-6DUE6-FMXZF-4LZHR"
     Const Rows As String = "
 UPDATE Admin SET Lang='{0}', Litsents='{1}';
-INSERT INTO Kysimused VALUES (1,'K1','Mis on punane?','lisa','est','p1.png'), (2,'K2','Kaks','','est',''), (3,'Q3','Red?','more','eng','');
+INSERT INTO Kysimused VALUES (1,'K1','Mis on punane?','lisa','est','p1.png'), (2,'K2','Kaks','','est',''), (3,'Q3','Red?','more','eng',''), (4,'Q4','No answers','','eng','');
 INSERT INTO Vastusevariandid VALUES (1,1,'Stopp',1), (2,1,'Mine',0), (3,2,'A',1), (4,3,'Yes',1);
-INSERT INTO Grupid VALUES (1,'G1','Seletus','est'), (2,'G2','Expl','eng');
+INSERT INTO Grupid VALUES (1,'G1','Seletus','est'), (2,'G2','Expl','eng'), (3,'G3','Empty','eng');
 INSERT INTO Grupi_kysimused VALUES (1,1,1), (2,1,2), (3,2,3);
 INSERT INTO Piletid VALUES (1,'B','Kirjeldus',2,1,20,'est');
 INSERT INTO Pileti_seaded VALUES (1,1,1,2);"
@@ -52,7 +52,7 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,2);"
         Assert.Equal("Start", Form.Button2.Text)
         Assert.Equal(Key, Form.TextBox1.Text)
         Assert.True(Form.TextBox1.Enabled)
-        Assert.Equal({"Questions eng (1)", "Questions est (2)"}, Form.GroupBox1.Controls.OfType(Of CheckBox).Select(Function(c) c.Text).OrderBy(Function(t) t))
+        Assert.Equal({"Questions eng (2)", "Questions est (2)"}, Form.GroupBox1.Controls.OfType(Of CheckBox).Select(Function(c) c.Text).OrderBy(Function(t) t))
         Form.Close()
     End Sub
 
@@ -106,12 +106,14 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,2);"
         Form.CheckBox2.Checked = True
         Assert.True(Form.CheckBox1.Checked)
         Dim Pack As XmlDocument = Export(Form, "est", "eng")
-        Assert.Equal(3, Pack.SelectNodes("//kysimus").Count)
-        Assert.Equal({"2:G2:3", "1:G1:1,2"}, Pack.SelectNodes("//grupid/grupp").Cast(Of XmlElement).Select(Function(g) g.GetAttribute("ID") & ":" & g.GetAttribute("nimi") & ":" & String.Join(",", g.SelectNodes("kid").Cast(Of XmlNode).Select(Function(k) k.InnerText))))
+        ' A question with no answer variants and a group with no questions are exported too.
+        Assert.Equal(4, Pack.SelectNodes("//kysimus").Count)
+        Assert.Equal("", CType(Pack.SelectSingleNode("//kysimus[@ID='4']/vv"), XmlElement).GetAttribute("tekst"))
+        Assert.Equal({"2:G2:3", "3:G3:", "1:G1:1,2"}, Pack.SelectNodes("//grupid/grupp").Cast(Of XmlElement).Select(Function(g) g.GetAttribute("ID") & ":" & g.GetAttribute("nimi") & ":" & String.Join(",", g.SelectNodes("kid").Cast(Of XmlNode).Select(Function(k) k.InnerText))))
         Dim Ticket As XmlElement = CType(Pack.SelectSingleNode("//piletid/pilet"), XmlElement)
         Assert.Equal({"1", "B", "Kirjeldus", "2", "1", "20", "est"}, {"ID", "nimi", "kirjeldus", "kysimusi", "vigu", "aega", "lang"}.Select(Function(a) Ticket.GetAttribute(a)))
         Assert.Equal("1:2", CType(Ticket.SelectSingleNode("gid"), XmlElement).GetAttribute("ID") & ":" & CType(Ticket.SelectSingleNode("gid"), XmlElement).GetAttribute("kysimusi"))
-        Assert.Equal("3" & vbCrLf & "2" & vbCrLf & "1", Form.Label3.Text)
+        Assert.Equal("4" & vbCrLf & "3" & vbCrLf & "1", Form.Label3.Text)
         Form.Close()
     End Sub
 
