@@ -68,8 +68,8 @@ Public Class Dictionary
 
     ''' <summary>
     ''' Adds a text for a key and language. A new key gets a new entry, and a known key without that
-    ''' language gets the language appended. When the key already has that language, no entry is
-    ''' added.
+    ''' language gets the language appended. When the key already has that language, its text is
+    ''' replaced and no entry is added.
     ''' </summary>
     Public Sub set_str(ByVal str_v2ljend As String, ByVal str_lang As String, ByVal str_vaste As String)
 
@@ -84,7 +84,11 @@ Public Class Dictionary
                 For Each el As Dict_vaste In elem.arr_Vaste
                     If Object.Equals(el.str_Lang, str_lang) = True Then
                         flag_lang = True
+                        ' el is a copy of the stored structure: the changed copy takes its place.
+                        Dim idx As Integer = elem.arr_Vaste.IndexOf(el)
                         el.str_Vaste = str_vaste
+                        elem.arr_Vaste(idx) = el
+                        Exit For
                     End If
                 Next
                 ' Reached once per matching key. Since set_str never creates a second entry for a

@@ -386,29 +386,35 @@ Public Class Form1
                     If Qvarcnt.Count = Qans_var.Count AndAlso Qvarcnt.Count > 0 Then
                         ReDim qvarid(Qvarcnt.Count - 1)
                         ReDim strvar(Qvarcnt.Count - 1)
-                        ' This shuffles by drawing random indexes until an unused text turns up.
-                        ' Answer texts within one question must be distinct: a repeated text is
-                        ' never accepted, so the loop would not finish.
+                        Dim loositud(Qvarcnt.Count - 1) As Object ' the drawn index of each placed text
+                        ' This shuffles by drawing random indexes until an unused index turns up,
+                        ' so two answers with the same text are both placed.
                         Do While cnt1 < Qvarcnt.Count
                             chk1 = Rnd1.Next(0, Qvarcnt.Count)
                             isinlist = False
                             For n1 = 0 To strvar.Length - 1
-                                ' Unfilled slots are Nothing and never equal a string, so only
-                                ' texts already placed are rejected.
-                                If Object.Equals(strvar(n1), Qvarcnt(chk1).ToString) Then
+                                ' Unfilled slots are Nothing and never equal an index, so only
+                                ' indexes already placed are rejected.
+                                If Object.Equals(loositud(n1), chk1) Then
                                     isinlist = True
                                 End If
                             Next
                             If isinlist = False Then ' Kui polnud, lisame vaste ja kasvatame sisenumbrit
                                 strvar(cnt1) = Qvarcnt(chk1)
                                 qvarid(cnt1) = Qans_var(chk1)
+                                loositud(cnt1) = chk1
                                 cnt1 += 1
                             End If
                         Loop
                         Q_rcrd.Kysimuse_oigedvaled = qvarid
                         Q_rcrd.Kysimuse_vastusevariandid = strvar
                     Else
-                        MsgBox(Dict.str("Küsimus on ilma vastusevariantideta (ID: {0})!") & vbCrLf & "Errnum: RNDQ_07", MsgBoxStyle.Information, Dict.str("Viga"))
+                        MsgBox(Dict.str("Küsimus on ilma vastusevariantideta (ID: {0})!", Q_rcrd.Kysimuste_ID.ToString) & vbCrLf & "Errnum: RNDQ_07", MsgBoxStyle.Information, Dict.str("Viga"))
+                        ' The question is shown and scored with no answers.
+                        ReDim qvarid(-1)
+                        ReDim strvar(-1)
+                        Q_rcrd.Kysimuse_oigedvaled = qvarid
+                        Q_rcrd.Kysimuse_vastusevariandid = strvar
                     End If
                     Wstr = ""
                     For n1 = 0 To strvar.Length - 1
@@ -620,9 +626,10 @@ Public Class Form1
         Dim pix As Integer = Panel2.Width - 2
         Dim tot As Integer = Me.Testiinfo.TI_Testi_aeg
         Dim prg As Integer = 1
-        ' Reaching the limit only stops the clock. The test itself is ended by the examinee.
+        ' Reaching the limit stops the clock and ends the test without asking.
         If Me.Testiinfo.TI_Kasutatud_minuteid = Me.Testiinfo.TI_Testi_aeg Then
             Timer1.Enabled = False
+            L6PETA_TEST(True)
             Exit Sub
         End If
         ' Seconds run 0 to 59. The tick after 59 adds a minute and resets to 0, so a minute is 60
@@ -642,14 +649,14 @@ Public Class Form1
         L6PETA_TEST()
     End Sub
 #Region "TESTI LÕPETAMINE"
-    Private Sub L6PETA_TEST()
+    Private Sub L6PETA_TEST(Optional ByVal Aeg_l2bi As Boolean = False)
         Dim Accessing As New OleDbConnection(JETACCESS)
         Dim MyCommand As New OleDbCommand
         Dim sKask As String = ""
         Dim Test_ID As Integer = Tulem.Tulemus_Save_ID ' Juhul kui on valitud anonüümne vastaja ei väljastata mingeid tulemusi
         Dim Msgtxt As MsgBoxResult
         ' Cancel leaves the test and the timer running unchanged.
-        Msgtxt = MsgBox(Dict.str("Kas soovid testi lõpetada?"), MsgBoxStyle.OkCancel, Dict.str("Otsusta"))
+        Msgtxt = If(Aeg_l2bi, MsgBoxResult.Ok, MsgBox(Dict.str("Kas soovid testi lõpetada?"), MsgBoxStyle.OkCancel, Dict.str("Otsusta")))
         Dim Grupy As ArrayList = Kysimused.KY_GKysimused
         Dim Eiko_pihta As Integer = 0
         Dim OtsuteArv As Integer = 0

@@ -573,7 +573,7 @@ Public Class IDTuvastus
         ELK_Testi_Kirjeldus_eraldaja1.TabIndex = 23
         ELK_Testi_Kirjeldus_eraldaja1.Text = MyParent.Dict.str("Anonüümne testitäitmine")
         ELK_Testi_Kirjeldus_eraldaja1.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
-        If MyParent.Testiinfo.TI_Isikukood <> "" Then
+        If MyParent.Testiinfo.TI_Testi_tyyp = "1" Then
             ELK_Testi_Kirjeldus_eraldaja1.Text = MyParent.Dict.str("Testi täitja: ") & MyParent.Testiinfo.TI_Isiku_nimi & " " & MyParent.Testiinfo.TI_Isikukood
         End If
         ELK_Testi_kirjeldus_syna.BorderStyle = BorderStyle.Fixed3D

@@ -445,14 +445,14 @@ Public Class Form1
                     If Object.Equals(KY_Tempkys_tekst.Count, KY_Tempkys_oigevale.Count) AndAlso KY_Tempkys_tekst.Count > 0 Then
                         ReDim TMP_ETTEVALMISTAGAST1(KY_Tempkys_tekst.Count - 1)
                         ReDim TMP_ETTEVALMISTAGAST2(KY_Tempkys_tekst.Count - 1)
-                        ' Shuffles the variants by drawing random positions and skipping texts
-                        ' already placed. Variants are told apart by text, so this loop only ends
-                        ' when all variant texts of a question differ.
+                        Dim Loositud(KY_Tempkys_tekst.Count - 1) As Object ' the drawn position of each placed variant
+                        ' Shuffles the variants by drawing random positions and skipping positions
+                        ' already placed, so variants with the same text are all placed.
                         Do While KY_grupi_kysimusi < KY_Tempkys_tekst.Count
                             TMP_TEM_ID = MitmesKysimus.Next(0, KY_Tempkys_tekst.Count)
                             KY_gruputempile_lisatud = False
                             For KY_kysimusidetempid = 0 To TMP_ETTEVALMISTAGAST2.Length - 1
-                                If Object.Equals(TMP_ETTEVALMISTAGAST2(KY_kysimusidetempid), KY_Tempkys_tekst(TMP_TEM_ID).ToString) Then
+                                If Object.Equals(Loositud(KY_kysimusidetempid), TMP_TEM_ID) Then
                                     KY_gruputempile_lisatud = True
                                 End If
                             Next
@@ -461,13 +461,19 @@ Public Class Form1
                                 ' The correct flag goes to the same slot as its text, which keeps
                                 ' the two arrays parallel for grading.
                                 TMP_ETTEVALMISTAGAST1(KY_grupi_kysimusi) = KY_Tempkys_oigevale(TMP_TEM_ID)
+                                Loositud(KY_grupi_kysimusi) = TMP_TEM_ID
                                 KY_grupi_kysimusi += 1
                             End If
                         Loop
                         KYS_kokkujuht.Kysimuse_oigedvaled = TMP_ETTEVALMISTAGAST1
                         KYS_kokkujuht.Kysimuse_vastusevariandid = TMP_ETTEVALMISTAGAST2
                     Else
-                        MsgBox(Dict.Str("Küsimus on ilma vastusevariantideta (ID: {0})!") & vbCrLf & "Errnum: RNDQ_07", 64, Dict.Str("Viga"))
+                        MsgBox(Dict.Str("Küsimus on ilma vastusevariantideta (ID: {0})!", KYS_kokkujuht.Kysimuste_ID.ToString) & vbCrLf & "Errnum: RNDQ_07", 64, Dict.Str("Viga"))
+                        ' The question is shown and scored with no variants.
+                        ReDim TMP_ETTEVALMISTAGAST1(-1)
+                        ReDim TMP_ETTEVALMISTAGAST2(-1)
+                        KYS_kokkujuht.Kysimuse_oigedvaled = TMP_ETTEVALMISTAGAST1
+                        KYS_kokkujuht.Kysimuse_vastusevariandid = TMP_ETTEVALMISTAGAST2
                     End If
                     TMPDSETKYSIMUSED_vastusvariandid = ""
                     For KY_kysimusidetempid = 0 To TMP_ETTEVALMISTAGAST2.Length - 1
@@ -477,7 +483,7 @@ Public Class Form1
                 Next
             End If
             ' Set even when some questions had no variants. Such questions keep their ID and text
-            ' but have no variant arrays.
+            ' and get empty variant arrays.
             PILET_LOODUD = True
         End If
     End Sub
@@ -715,10 +721,11 @@ Public Class Form1
         Dim kokku_min As Integer = CInt(Testiinfo.TI_Testi_aeg)
         Dim aeg_lbl_width As Integer = 1
 
-        ' The timer stops once used minutes reach the test time. Ending the test is left to
-        ' L6PETA_TEST.
+        ' Once used minutes reach the test time, the timer stops and L6PETA_TEST ends the test
+        ' without asking.
         If Testiinfo.TI_Kasutatud_minuteid = CDbl(Testiinfo.TI_Testi_aeg) Then
             Timer1.Enabled = False
+            Call L6PETA_TEST(True)
             Exit Sub
         End If
 
@@ -746,14 +753,14 @@ Public Class Form1
         Call L6PETA_TEST()
 
     End Sub
-    Private Sub L6PETA_TEST()
+    Private Sub L6PETA_TEST(Optional ByVal Aeg_l2bi As Boolean = False)
         Dim ACC_CONN As New System.Data.OleDb.OleDbConnection(JETACCESS)
         Dim TMPCOMM As New System.Data.OleDb.OleDbCommand
         Dim SQL_sNTAKS As String = ""
         Dim Kysimus As LanlaTro.Kysimused.Kysimus
         Dim ID As Integer = CInt(Tulem.Tulemus_Save_ID)
 
-        Dim MsgB As MsgBoxResult = MsgBox(Dict.Str("Kas soovid testi lõpetada?"), MsgBoxStyle.OkCancel, Dict.Str("Otsusta"))
+        Dim MsgB As MsgBoxResult = If(Aeg_l2bi, MsgBoxResult.Ok, MsgBox(Dict.Str("Kas soovid testi lõpetada?"), MsgBoxStyle.OkCancel, Dict.Str("Otsusta")))
         Dim Kysimusi_Kokku As ArrayList = Kysimused.KY_GKysimused
         Dim Oige_Vastatud As Integer = 0
         Dim Kysimus_Kokku As Integer = Kysimused.KY_Testis_kysimusi_vastamiseks
@@ -894,6 +901,10 @@ Public Class Form1
     End Sub
 
     Private Sub Valesti_edasitagasi()
+        ' The set of review buttons that this review replaces goes first.
+        Loetelusse.Dispose()
+        Edasi.Dispose()
+        Tagasi.Dispose()
         Loetelusse = New Button
         Edasi = New Button
         Tagasi = New Button
@@ -1253,6 +1264,13 @@ Public Class Form1
         StatusBarPanel2.Text = ""
         TextBox1.Text = ""
         Osuti.Width = 1
+        ' A review cleared Panel3 and hid Button1: Label3, Button2 and Button1 come back, and the
+        ' review buttons go.
+        Panel3.Controls.AddRange({Button2, Label3})
+        Button1.Visible = True
+        Loetelusse.Dispose()
+        Edasi.Dispose()
+        Tagasi.Dispose()
         GOGOGO()
     End Sub
 

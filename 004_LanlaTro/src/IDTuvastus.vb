@@ -587,8 +587,8 @@ Public Class IDTuvastus
         Label_2.TabIndex = 23
         Label_2.Text = MyParent.Dict.get_str("Anonüümne testitäitmine")
         Label_2.TextAlign = ContentAlignment.MiddleLeft
-        ' When an ID code is set, the anonymous text is replaced by the examinee's name and code.
-        If MyParent.Testiinfo.TI_Isikukood <> "" Then
+        ' For a graded test, the anonymous text is replaced by the examinee's name and code.
+        If MyParent.Testiinfo.TI_Testi_tyyp = "1" Then
             Label_2.text = MyParent.Dict.get_str("Testi täitja: ") + MyParent.Testiinfo.TI_Isiku_nimi + " " + MyParent.Testiinfo.TI_Isikukood
         End If
 

@@ -15,14 +15,15 @@ Public Class ExamTests
         End Sub
     End Class
 
-    ' Ticket B (est) draws all three questions of group 1 and allows one mistake.
+    ' Ticket B (est) draws all three questions of group 1 and allows one mistake. Ticket E (eng)
+    ' draws both questions of group 2: one has two variants of the same text, the other none.
     Const Rows As String = "
-INSERT INTO Kysimused VALUES (1,'K1','Mis on punane?','','est','p1.png'), (2,'K2','Kumb on õige?','','est',''), (3,'K3','Kolmas?','','est',''), (4,'Q1','First?','','eng','');
-INSERT INTO Vastusevariandid VALUES (1,1,'Stopp',1), (2,1,'Mine',0), (3,2,'Jah',1), (4,2,'Ka jah',1), (5,3,'A',0), (6,3,'B',1), (7,4,'Yes',1);
+INSERT INTO Kysimused VALUES (1,'K1','Mis on punane?','','est','p1.png'), (2,'K2','Kumb on õige?','','est',''), (3,'K3','Kolmas?','','est',''), (4,'Q1','First?','','eng',''), (5,'Q2','Second?','','eng','');
+INSERT INTO Vastusevariandid VALUES (1,1,'Stopp',1), (2,1,'Mine',0), (3,2,'Jah',1), (4,2,'Ka jah',1), (5,3,'A',0), (6,3,'B',1), (7,4,'Yes',1), (8,4,'Yes',1);
 INSERT INTO Grupid VALUES (1,'G1','','est'), (2,'G2','','eng');
-INSERT INTO Grupi_kysimused VALUES (1,1,1), (2,1,2), (3,1,3), (4,2,4);
-INSERT INTO Piletid VALUES (1,'B','Kirjeldus',3,1,20,'est'), (2,'E','Desc',1,0,10,'eng');
-INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
+INSERT INTO Grupi_kysimused VALUES (1,1,1), (2,1,2), (3,1,3), (4,2,4), (5,2,5);
+INSERT INTO Piletid VALUES (1,'B','Kirjeldus',3,1,20,'est'), (2,'E','Desc',2,0,10,'eng');
+INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,2);"
 
     Private Dir As String = MakeDb(Rows)
     Private Form As Exam
@@ -269,6 +270,8 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
         Assert.False(Dialog.IsDisposed)
         Click(Dialog, T("Loobu"))
         Assert.Equal(T("Vastaja määramine"), Dialog.Text)
+        ' The same message in Russian.
+        Assert.Equal("Билет не выбран или введенное время выполнения теста менее одной минуты.", New Dictionary With {.Dict_lang = "rus"}.str("Piletit pole valitud on testi täitmiseks sisestatud aeg alla ühe minuti"))
     End Sub
 
     <Fact>
@@ -322,8 +325,19 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
         Next
         Assert.Equal(T("Aeg: ") & "1m 0s", Form.Label1.Text)
         Assert.True(Form.Osuti.Width > 1)
-        Tick.Invoke(Form, {Form.Timer1, EventArgs.Empty})
+        ' The tick past the limit ends the test without asking and shows the results.
+        Using Answer As New Answers
+            Answer.Steps.Add(Function()
+                                 If Not Form.F_Testitulemused.Visible Then Return False
+                                 Form.F_Testitulemused.Close()
+                                 Return True
+                             End Function)
+            Tick.Invoke(Form, {Form.Timer1, EventArgs.Empty})
+            Assert.Empty(Answer.Texts)
+            Assert.Empty(Answer.Steps)
+        End Using
         Assert.False(Form.Timer1.Enabled)
+        Assert.NotEqual("N/A", Query(Dir, "SELECT Tulemus FROM Tulemused").Rows(0)(0))
     End Sub
 
     <Fact>
@@ -352,13 +366,23 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,3), (2,2,2,1);"
 
     <Fact>
     Public Sub APracticeRunIsNeverSaved()
-        StartExam(False, "eng")
-        Assert.Equal(1, QuestionButtons().Count)
-        Answer(1, "Yes")
+        ToTicketStep(False, "eng")
+        Find(Dialog, T("Anonüümne testitäitmine"))
+        Using Answer As New Answers
+            Click(Dialog, T("Alusta"))
+            Assert.Contains("RNDQ_07", Answer.Texts.Single)
+        End Using
+        ' Both variants named Yes are shown and ticked; the question without variants shows none.
+        Dim Shown As New List(Of Integer)
+        For n As Integer = 1 To 2
+            Answer(n, "Yes")
+            Shown.Add(Form.Panel5.Controls.Count)
+        Next
+        Assert.Equal({0, 4}, Shown.OrderBy(Function(c) c))
         Using Answer As New Answers
             Answer.Steps.Add(Function()
                                  If Not Form.F_Testitulemused.Visible Then Return False
-                                 Assert.Equal("1", Form.F_Testitulemused.TextBox2.Text)
+                                 Assert.Equal("2", Form.F_Testitulemused.TextBox2.Text)
                                  Form.F_Testitulemused.Close()
                                  Return True
                              End Function)
