@@ -200,7 +200,7 @@ Public Class Form1
                                         .WriteEndAttribute()
 
                                         .WriteStartAttribute("kys2", Nothing)
-                                        .WriteString(dRow.Item("Kysimus_add"))
+                                        .WriteString(dRow.Item("Kysimus_add").ToString)
                                         .WriteEndAttribute()
 
                                         .WriteStartAttribute("lang", Nothing)

@@ -6,7 +6,7 @@ Public Class ExportTests
     Const Key As String = "DEW3A-6DUE6-FMXZF-4LZHR"
     Const Rows As String = "
 UPDATE Admin SET Lang='{0}', Litsents='{1}';
-INSERT INTO Kysimused VALUES (1,'K1','Mis on punane?','lisa','est','p1.png'), (2,'K2','Kaks','','est',''), (3,'Q3','Red?','more','eng',''), (4,'Q4','No answers','','eng','');
+INSERT INTO Kysimused VALUES (1,'K1','Mis on punane?','lisa','est','p1.png'), (2,'K2','Kaks','','est',''), (3,'Q3','Red?','more','eng',''), (4,'Q4','No answers',NULL,'eng','');
 INSERT INTO Vastusevariandid VALUES (1,1,'Stopp',1), (2,1,'Mine',0), (3,2,'A',1), (4,3,'Yes',1);
 INSERT INTO Grupid VALUES (1,'G1','Seletus','est'), (2,'G2','Expl','eng'), (3,'G3','Empty','eng');
 INSERT INTO Grupi_kysimused VALUES (1,1,1), (2,1,2), (3,2,3);
@@ -106,7 +106,7 @@ INSERT INTO Pileti_seaded VALUES (1,1,1,2);"
         Form.CheckBox2.Checked = True
         Assert.True(Form.CheckBox1.Checked)
         Dim Pack As XmlDocument = Export(Form, "est", "eng")
-        ' A question with no answer variants and a group with no questions are exported too.
+        ' A question with no answer variants and no added text, and a group with no questions, are exported too.
         Assert.Equal(4, Pack.SelectNodes("//kysimus").Count)
         Assert.Equal("", CType(Pack.SelectSingleNode("//kysimus[@ID='4']/vv"), XmlElement).GetAttribute("tekst"))
         Assert.Equal({"2:G2:3", "3:G3:", "1:G1:1,2"}, Pack.SelectNodes("//grupid/grupp").Cast(Of XmlElement).Select(Function(g) g.GetAttribute("ID") & ":" & g.GetAttribute("nimi") & ":" & String.Join(",", g.SelectNodes("kid").Cast(Of XmlNode).Select(Function(k) k.InnerText))))
