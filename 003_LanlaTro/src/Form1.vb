@@ -701,8 +701,8 @@ Public Class Form1
 
                     ' A question counts as correct only when every option's 0/1 tick matches its
                     ' flag, e.g. "1,0,0," against "1,0,0,". An untouched question yields "" and so
-                    ' always counts as wrong. Oigevale must hold 0 or 1 for the texts to be able
-                    ' to match.
+                    ' counts as wrong, unless it has no answers. Oigevale must hold 0 or 1 for the
+                    ' texts to be able to match.
                     If Vastatav_koosseis = Vastatav_otsus Then
                         OtsuteArv += 1
                     Else
