@@ -44,7 +44,7 @@ namespace IDUTILLib
         }
     }
 
-    [ComImport, Guid("55121C22-6AD2-43B3-9AB0-73C222156560"), TypeLibType((short) 0x1040)]
+    [ComImport, Guid("55121C22-6AD2-43B3-9AB0-73C222156560"), TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
     public interface Icard
     {
         [DispId(1)]
@@ -67,7 +67,7 @@ namespace IDUTILLib
     {
     }
 
-    [ComEventInterface(typeof(IcardEvents), typeof(IcardEvents_EventProvider)), ComVisible(false), TypeLibType((short) 0x10)]
+    [ComEventInterface(typeof(IcardEvents), typeof(IcardEvents_EventProvider)), ComVisible(false), TypeLibType(TypeLibTypeFlags.FHidden)]
     public interface IcardEvents_Event
     {
         event IcardEvents_CardInsertedEventHandler CardInserted;
@@ -78,7 +78,7 @@ namespace IDUTILLib
     /// Dispatch-only, so the DispIds below, not the method order, decide which handler each
     /// notification reaches.
     /// </summary>
-    [ComImport, Guid("AD969B72-1EDF-44CC-8CCD-6C061B7286DF"), TypeLibType((short) 0x1000), InterfaceType((short) 2)]
+    [ComImport, Guid("AD969B72-1EDF-44CC-8CCD-6C061B7286DF"), TypeLibType(TypeLibTypeFlags.FDispatchable), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface IcardEvents
     {
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(1)]
@@ -96,7 +96,7 @@ namespace IDUTILLib
     /// <summary>
     /// The double null ends the list of source interfaces; IcardEvents is the only one.
     /// </summary>
-    [ComImport, ClassInterface(ClassInterfaceType.None), ComSourceInterfaces("IDUTILLib.IcardEvents\0\0"), TypeLibType((short) 2), Guid("7F9F89F2-F12B-4B25-9C69-7358F38B898B")]
+    [ComImport, ClassInterface(ClassInterfaceType.None), ComSourceInterfaces("IDUTILLib.IcardEvents\0\0"), TypeLibType(TypeLibTypeFlags.FCanCreate), Guid("7F9F89F2-F12B-4B25-9C69-7358F38B898B")]
     public class cardClass : Icard, card, IcardEvents_Event
     {
         [DispId(1)]

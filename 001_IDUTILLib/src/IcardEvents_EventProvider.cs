@@ -20,10 +20,8 @@ namespace IDUTILLib
 
 		private void Init()
 		{
-			UCOMIConnectionPoint pCP = null;
 			Guid riid = new Guid(new byte[] { 114, 155, 150, 173, 223, 30, 204, 68, 140, 205, 108, 6, 27, 114, 134, 223 });
-			m_ConnectionPointContainer.FindConnectionPoint(ref riid, out pCP);
-			m_ConnectionPoint = (UCOMIConnectionPoint)pCP;
+			m_ConnectionPointContainer.FindConnectionPoint(ref riid, out m_ConnectionPoint);
 			m_aEventSinkHelpers = new ArrayList();
 		}
 
@@ -41,11 +39,9 @@ namespace IDUTILLib
 					Init();
 				}
 				IcardEvents_SinkHelper icardEvents_SinkHelper = new IcardEvents_SinkHelper();
-				int pdwCookie = 0;
 				// Each handler gets its own sink and Advise cookie. The cookie is kept so Unadvise
 				// detaches exactly that sink.
-				m_ConnectionPoint.Advise(icardEvents_SinkHelper, out pdwCookie);
-				icardEvents_SinkHelper.m_dwCookie = pdwCookie;
+				m_ConnectionPoint.Advise(icardEvents_SinkHelper, out icardEvents_SinkHelper.m_dwCookie);
 				icardEvents_SinkHelper.m_CardRemovedDelegate = eventHandler;
 				m_aEventSinkHelpers.Add(icardEvents_SinkHelper);
 			}
@@ -100,9 +96,7 @@ namespace IDUTILLib
 					Init();
 				}
 				IcardEvents_SinkHelper icardEvents_SinkHelper = new IcardEvents_SinkHelper();
-				int pdwCookie = 0;
-				m_ConnectionPoint.Advise(icardEvents_SinkHelper, out pdwCookie);
-				icardEvents_SinkHelper.m_dwCookie = pdwCookie;
+				m_ConnectionPoint.Advise(icardEvents_SinkHelper, out icardEvents_SinkHelper.m_dwCookie);
 				icardEvents_SinkHelper.m_CardInsertedDelegate = eventHandler;
 				m_aEventSinkHelpers.Add(icardEvents_SinkHelper);
 			}
