@@ -104,7 +104,7 @@ Public Class Form1
         Application.DoEvents()
 
         If Kysimused.KY_GKysimusi = 0 Then
-            MsgBox(Dict.Str("STRT_01"), 16, Dict.Str("Viga"))
+            MsgBox(Dict.Str("STRT_01"), MsgBoxStyle.Critical, Dict.Str("Viga"))
             Exit Sub
         End If
 
@@ -180,7 +180,7 @@ Public Class Form1
             VALITUD_KYSIMUS = 0
             Vaheta_Testi_Kysimust()
         Else
-            MsgBox(Dict.Str("STRT_03"), 16, Dict.Str("Viga"))
+            MsgBox(Dict.Str("STRT_03"), MsgBoxStyle.Critical, Dict.Str("Viga"))
             End
         End If
 
@@ -319,7 +319,7 @@ Public Class Form1
                     End If
                 Next
             Else
-                MsgBox(Dict.Str("Küsimuse loomine ebaõnnestus!") & vbCrLf & "Errnum: RNDQ_03", 64, Dict.Str("Viga"))
+                MsgBox(Dict.Str("Küsimuse loomine ebaõnnestus!") & vbCrLf & "Errnum: RNDQ_03", MsgBoxStyle.Information, Dict.Str("Viga"))
                 Exit Sub
             End If
 
@@ -340,13 +340,13 @@ Public Class Form1
                     End If
                 Next
             Else
-                MsgBox(Dict.Str("Küsimuse loomine ebaõnnestus!") & vbCrLf & "Errnum: RNDQ_04", 64, Dict.Str("Viga"))
+                MsgBox(Dict.Str("Küsimuse loomine ebaõnnestus!") & vbCrLf & "Errnum: RNDQ_04", MsgBoxStyle.Information, Dict.Str("Viga"))
                 Exit Sub
             End If
 
             ' The question and group lists are filled in pairs and must stay the same length.
             If Not Object.Equals(KY_Tempkys_id.Count, KY_Tempkys_grupi_id.Count) Then
-                MsgBox(Dict.Str("Pileti loomine ebaõnnestus! Välju programmist ja proovi uuesti!") & vbCrLf & "Errnum: RNDQ_05", 64, Dict.Str("Viga"))
+                MsgBox(Dict.Str("Pileti loomine ebaõnnestus! Välju programmist ja proovi uuesti!") & vbCrLf & "Errnum: RNDQ_05", MsgBoxStyle.Information, Dict.Str("Viga"))
                 Exit Sub
             End If
 
@@ -384,7 +384,7 @@ Public Class Form1
             Next
 
             If KY_ArrGKysimus.Count = 0 Then
-                MsgBox(Dict.Str("Küsimuste nimekirjas pole ühtegi küsimust!") & vbCrLf & "Errnum: RNDQ_06", 64, Dict.Str("Viga"))
+                MsgBox(Dict.Str("Küsimuste nimekirjas pole ühtegi küsimust!") & vbCrLf & "Errnum: RNDQ_06", MsgBoxStyle.Information, Dict.Str("Viga"))
                 Exit Sub
             End If
 
@@ -468,7 +468,7 @@ Public Class Form1
                         KYS_kokkujuht.Kysimuse_oigedvaled = TMP_ETTEVALMISTAGAST1
                         KYS_kokkujuht.Kysimuse_vastusevariandid = TMP_ETTEVALMISTAGAST2
                     Else
-                        MsgBox(Dict.Str("Küsimus on ilma vastusevariantideta (ID: {0})!", KYS_kokkujuht.Kysimuste_ID.ToString) & vbCrLf & "Errnum: RNDQ_07", 64, Dict.Str("Viga"))
+                        MsgBox(Dict.Str("Küsimus on ilma vastusevariantideta (ID: {0})!", KYS_kokkujuht.Kysimuste_ID.ToString) & vbCrLf & "Errnum: RNDQ_07", MsgBoxStyle.Information, Dict.Str("Viga"))
                         ' The question is shown and scored with no variants.
                         ReDim TMP_ETTEVALMISTAGAST1(-1)
                         ReDim TMP_ETTEVALMISTAGAST2(-1)
@@ -1174,7 +1174,7 @@ Public Class Form1
                 ' with none leaves the default folders in place.
                 If is_conf_file Then
                     If Not gotDBP Or Not gotpicsp Then
-                        MsgBox(Dict.Str("GETA_01") & vbCrLf & "Errnum: GETA_01", 16, Dict.Str("Viga")) 'VIGA: konfi asukoha määramine
+                        MsgBox(Dict.Str("GETA_01") & vbCrLf & "Errnum: GETA_01", MsgBoxStyle.Critical, Dict.Str("Viga")) 'VIGA: konfi asukoha määramine
                         End
                     End If
                 End If
@@ -1192,17 +1192,17 @@ Public Class Form1
                 JETACCESS = "provider=Microsoft.Jet.OLEDB.4.0;data source=" & DPATH_BOLD & "/" & nname & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
             Else
                 If is_conf_file Then
-                    MsgBox(Dict.Str("GETA_02") & vbCrLf & "Errnum: GETA_02", 16, Dict.Str("Viga")) 'VIGA: andmebaasi pole, conffaili positiivne
+                    MsgBox(Dict.Str("GETA_02") & vbCrLf & "Errnum: GETA_02", MsgBoxStyle.Critical, Dict.Str("Viga")) 'VIGA: andmebaasi pole, conffaili positiivne
                 Else
-                    MsgBox(Dict.Str("GETA_03") & vbCrLf & "Errnum: GETA_03", 16, Dict.Str("Viga")) 'VIGA: andmebaasi pole, konffaili negatiivne
+                    MsgBox(Dict.Str("GETA_03") & vbCrLf & "Errnum: GETA_03", MsgBoxStyle.Critical, Dict.Str("Viga")) 'VIGA: andmebaasi pole, konffaili negatiivne
                 End If
                 End
             End If
         Else
             If is_conf_file Then
-                MsgBox(Dict.Str("GETA_02") & vbCrLf & "Errnum: GETA_04", 16, Dict.Str("Viga")) 'VIGA: andmebaasi pole, conffaili positiivne
+                MsgBox(Dict.Str("GETA_02") & vbCrLf & "Errnum: GETA_04", MsgBoxStyle.Critical, Dict.Str("Viga")) 'VIGA: andmebaasi pole, conffaili positiivne
             Else
-                MsgBox(Dict.Str("GETA_03") & vbCrLf & "Errnum: GETA_05", 16, Dict.Str("Viga")) 'VIGA: andmebaasi pole, konffaili negatiivne
+                MsgBox(Dict.Str("GETA_03") & vbCrLf & "Errnum: GETA_05", MsgBoxStyle.Critical, Dict.Str("Viga")) 'VIGA: andmebaasi pole, konffaili negatiivne
             End If
             End
         End If
@@ -1216,7 +1216,7 @@ Public Class Form1
             oDA.Fill(oDS)
             aACC_CONN.Close()
         Catch err As Exception
-            MsgBox(Dict.Str("GETA_06") & vbCrLf & "Errnum: GETA_06", 16, Dict.Str("Viga"))
+            MsgBox(Dict.Str("GETA_06") & vbCrLf & "Errnum: GETA_06", MsgBoxStyle.Critical, Dict.Str("Viga"))
             End
         Finally
             If Not aACC_CONN.State = ConnectionState.Closed Then
