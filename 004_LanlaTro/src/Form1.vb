@@ -91,7 +91,7 @@ Public Class Form1
         Dim TMPDSET As New System.Data.DataSet
 
         Dim MAX_Tulem_ID As Integer = 1
-        Dim SQL_sNTAKS As String = ""
+        Dim SQL_lause As String = ""
         Dim TMP_GR As Object = Testiinfo(Testiinfo.TI_Valitud_grupi_arrID)
         StatusBarPanel2.Text = Dict.Str("Vastaja: ") & Testiinfo.TI_Isiku_nimi & " " & Testiinfo.TI_Isikukood
         StatusBarPanel1.Text = Dict.Str("Test: ") & TMP_GR.nimi.ToString & "_" & LANG
@@ -140,12 +140,12 @@ Public Class Form1
                     ' below fails.
                     Tulem.Tulemus_Save_ID = MAX_Tulem_ID
 
-                    SQL_sNTAKS = _
+                    SQL_lause = _
                        "INSERT INTO Tulemused " & _
                         "(Nimi,Isikukood,Pileti_nimi,Kysimusi,Tulemus,Test_alustatud,Id) " & _
                         "VALUES (?,?,?,?,'N/A',?,?)"
 
-                    TMPCOMM = New System.Data.OleDb.OleDbCommand(SQL_sNTAKS, ACC_CONN)
+                    TMPCOMM = New System.Data.OleDb.OleDbCommand(SQL_lause, ACC_CONN)
                     ' OleDb ignores parameter names and binds by position, so these must be added
                     ' in the same order as the ? marks. Nothing values are passed as empty
                     ' strings.
@@ -154,8 +154,8 @@ Public Class Form1
                     TMPCOMM.Parameters.AddWithValue("@Pileti_nimi", If(Tulem.Tulemus_Pileti_nimi, ""))
                     TMPCOMM.Parameters.AddWithValue("@Kysimusi", If(Tulem.Tulemus_Kysimusi, ""))
                     ' The start time is stored as text in the current culture's short date and
-                    ' time format, as the end time is at 715.
-                    TMPCOMM.Parameters.AddWithValue("@Test_alustatud", DateTime.Now.ToShortDateString().ToString & " " & DateTime.Now.ToShortTimeString().ToString)
+                    ' time format, as L6PETA_TEST stores the end time.
+                    TMPCOMM.Parameters.AddWithValue("@Test_alustatud", DateTime.Now.ToShortDateString() & " " & DateTime.Now.ToShortTimeString())
                     TMPCOMM.Parameters.AddWithValue("@Id", MAX_Tulem_ID)
                     TMPCOMM.ExecuteNonQuery()
                     ACC_CONN.Close()
@@ -198,7 +198,7 @@ Public Class Form1
         Dim TMPDSETGRUPI_KYSIMUS As New System.Data.DataSet
         Dim TMPDSETKYSIMUSED As New System.Data.DataSet
         Dim TMPDSETKYSIMUSED2 As New System.Data.DataSet
-        Dim TMPDAVASTUSVARIANDID2 As New System.Data.DataSet
+        Dim TMPDSETVASTUSVARIANDID As New System.Data.DataSet
 
         Dim KY_Tempkys_grupi_id As New ArrayList
         Dim KY_Tempkys_id As New ArrayList
@@ -214,13 +214,13 @@ Public Class Form1
         Dim KY_kysimused_grupiID As Integer
         Dim KY_kysimusitempid As Integer
         Dim KY_kysimuste_id As Integer
-        Dim KYS_piletitikysimusi As Integer = CInt(Tulem.Tulemus_Pileti_Id)
+        Dim KYS_pileti_id As Integer = CInt(Tulem.Tulemus_Pileti_Id)
         Dim KYS_testikysimusi As Integer
         Dim KY_gruputempile_lisatud As Boolean
         Dim SQL_KYSIMUSED As String = "SELECT * FROM Kysimused WHERE ID IN (SELECT Kysimuse_ID FROM Grupi_kysimused WHERE Grupi_ID IN "
         Dim KY_kokkuloodud As Boolean
         Dim MitmesKysimus As Random
-        Dim TMPDSETKYSIMUSED_tekstid As String = "("
+        Dim SQL_IN_loend As String = "("
         Dim TMPDSETKYSIMUSED_vastusvariandid As Object = ""
 
         TMP_GR = Testiinfo(Testiinfo.TI_Valitud_grupi_arrID)
@@ -228,9 +228,9 @@ Public Class Form1
         KYS_testigrupiid = CInt(TMP_GR.id)
         KY_grupi_kysimusi = 0
         Dim TMP_TEM_ID As Integer = 0
-        Dim TMP_ETTEVALMISTAGAST1 As Integer()
-        Dim TMP_ETTEVALMISTAGAST2 As String()
-        Dim KYS_kokkujuht As LanlaTro.Kysimused.Kysimus
+        Dim Segatud_oigevaled As Integer()
+        Dim Segatud_variandid As String()
+        Dim KYS_uus_kysimus As LanlaTro.Kysimused.Kysimus
         Dim KY_kysimusidetempid As Integer = 0
         KY_kysimused_grupiID = 0
         MitmesKysimus = New Random
@@ -238,14 +238,14 @@ Public Class Form1
         KY_gruputempile_lisatud = False
         KY_kysimusitempid = 0
         KY_kysimuste_id = 0
-        KYS_kokkujuht = Nothing
+        KYS_uus_kysimus = Nothing
 
         PILET_LOODUD = False
         ' A ticket Id of zero or less builds nothing, and PILET_LOODUD stays False.
-        If KYS_piletitikysimusi > 0 Then
+        If KYS_pileti_id > 0 Then
             Try
                 ACC_CONN.Open()
-                TMPDAPILET_SEADED = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM Pileti_seaded WHERE Pileti_ID=" & KYS_piletitikysimusi.ToString, ACC_CONN)
+                TMPDAPILET_SEADED = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM Pileti_seaded WHERE Pileti_ID=" & KYS_pileti_id.ToString, ACC_CONN)
                 TMPDAPILET_SEADED.Fill(TMPDSETPILET_SEADED)
                 ACC_CONN.Close()
             Catch err As Exception
@@ -258,11 +258,11 @@ Public Class Form1
             End Try
 
             If TMPDSETPILET_SEADED.Tables.Count = 1 Then
-                For Each TMPDAPILET_ROW As System.Data.DataRow In TMPDSETPILET_SEADED.Tables(0).Rows
+                For Each ROW_seade As System.Data.DataRow In TMPDSETPILET_SEADED.Tables(0).Rows
                     ' Rows with a zero or negative group or count are skipped.
-                    If CInt(TMPDAPILET_ROW("Grupi_ID")) > 0 AndAlso CInt(TMPDAPILET_ROW("Kysimusi")) > 0 Then
-                        KY_Tempgruppi_id.Add(CInt(TMPDAPILET_ROW("Grupi_ID")))
-                        KY_Tempgruppi_kys.Add(CInt(TMPDAPILET_ROW("Kysimusi")))
+                    If CInt(ROW_seade("Grupi_ID")) > 0 AndAlso CInt(ROW_seade("Kysimusi")) > 0 Then
+                        KY_Tempgruppi_id.Add(CInt(ROW_seade("Grupi_ID")))
+                        KY_Tempgruppi_kys.Add(CInt(ROW_seade("Kysimusi")))
                     End If
                 Next
             End If
@@ -274,10 +274,10 @@ Public Class Form1
                 For Each Grupp As Object In KY_Tempgruppi_id
                     ' Builds an IN list, so groups 3 and 7 give "(3,7)". The separator is empty
                     ' before the first item and a comma after it.
-                    TMPDSETKYSIMUSED_tekstid = TMPDSETKYSIMUSED_tekstid & (TMPDSETKYSIMUSED_vastusvariandid & Grupp.ToString)
+                    SQL_IN_loend = SQL_IN_loend & (TMPDSETKYSIMUSED_vastusvariandid & Grupp.ToString)
                     TMPDSETKYSIMUSED_vastusvariandid = ","
                 Next
-                TMPDSETKYSIMUSED_tekstid = TMPDSETKYSIMUSED_tekstid & ")"
+                SQL_IN_loend = SQL_IN_loend & ")"
             End If
 
             Try
@@ -285,8 +285,8 @@ Public Class Form1
 
                 ' SQL_KYSIMUSED already opens a subquery bracket, so one more ")" is appended to
                 ' close it.
-                TMPDAKYSIMUSED = New System.Data.OleDb.OleDbDataAdapter(SQL_KYSIMUSED & TMPDSETKYSIMUSED_tekstid & ")", ACC_CONN)
-                TMPDAGRUPI_KYSIMUS = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM Grupi_kysimused WHERE Grupi_Id IN " & TMPDSETKYSIMUSED_tekstid, ACC_CONN)
+                TMPDAKYSIMUSED = New System.Data.OleDb.OleDbDataAdapter(SQL_KYSIMUSED & SQL_IN_loend & ")", ACC_CONN)
+                TMPDAGRUPI_KYSIMUS = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM Grupi_kysimused WHERE Grupi_Id IN " & SQL_IN_loend, ACC_CONN)
                 TMPDAGRUPI_KYSIMUS.Fill(TMPDSETGRUPI_KYSIMUS)
                 TMPDAKYSIMUSED.Fill(TMPDSETKYSIMUSED)
                 ACC_CONN.Close()
@@ -306,7 +306,7 @@ Public Class Form1
                 For Each ROW_kyGR As System.Data.DataRow In TMPDSETGRUPI_KYSIMUS.Tables(0).Rows
                     KY_kokkuloodud = False
                     ' A question that belongs to several groups is kept once, under the first
-                    ' group row read. It then counts only for that group at 306.
+                    ' group row read. It then counts only for that group in the check below.
                     For Each KysimuseId As Object In KY_Tempkys_id
                         If Object.Equals(KysimuseId.ToString, ROW_kyGR("Kysimuse_ID").ToString) Then
                             KY_kokkuloodud = True
@@ -332,7 +332,7 @@ Public Class Form1
                         End If
                     Next
                     ' Every group must have at least as many distinct questions as the ticket asks
-                    ' for. The draw loop at 325 only ends when enough unused questions of the
+                    ' for. The draw loop below only ends when enough unused questions of the
                     ' group can be found.
                     If KY_grupi_kysimusi < CInt(ROW_kyKY("Kysimusi")) Then
                         MsgBox(Dict.Str("Grupis {0} ei ole piisavalt küsimusi selle pileti jaoks!", ROW_kyKY("Grupi_ID").ToString))
@@ -361,7 +361,7 @@ Public Class Form1
                         Do Until KY_kokkuloodud
                             ' Draws from all candidates and retries until the pick belongs to the
                             ' current group and has not been chosen before. Whether this ends
-                            ' rests on the count check at 306.
+                            ' rests on the count check above.
                             KY_kysimusitempid = MitmesKysimus.Next(0, KY_Tempkys_id.Count)
                             KY_kysimuste_id = CInt(KY_Tempkys_id(KY_kysimusitempid))
                             If Object.Equals(KY_kysimused_grupiID.ToString, KY_Tempkys_grupi_id(KY_kysimusitempid).ToString) Then
@@ -389,23 +389,23 @@ Public Class Form1
             End If
 
             TMPDSETKYSIMUSED_vastusvariandid = ""
-            TMPDSETKYSIMUSED_tekstid = "("
+            SQL_IN_loend = "("
             For Each Valitud As Object In KY_ArrGKysimus
-                TMPDSETKYSIMUSED_tekstid = TMPDSETKYSIMUSED_tekstid & (TMPDSETKYSIMUSED_vastusvariandid & Valitud.ToString)
+                SQL_IN_loend = SQL_IN_loend & (TMPDSETKYSIMUSED_vastusvariandid & Valitud.ToString)
                 TMPDSETKYSIMUSED_vastusvariandid = ","
             Next
-            TMPDSETKYSIMUSED_tekstid = TMPDSETKYSIMUSED_tekstid & ")"
+            SQL_IN_loend = SQL_IN_loend & ")"
 
             Try
                 ACC_CONN.Open()
                 ' This query has no ORDER BY, so questions are added in the order the database
                 ' returns them, not the order they were drawn.
-                TMPDAKYSIMUSED2 = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM Kysimused WHERE Id IN " & TMPDSETKYSIMUSED_tekstid, ACC_CONN)
+                TMPDAKYSIMUSED2 = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM Kysimused WHERE Id IN " & SQL_IN_loend, ACC_CONN)
                 TMPDAKYSIMUSED2.Fill(TMPDSETKYSIMUSED2)
                 ' Variants are fetched once for all chosen questions and matched to each question
                 ' by Kysimuse_ID below.
-                TMPDAVASTUSVARIANDID = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM Vastusevariandid WHERE Kysimuse_ID IN " & TMPDSETKYSIMUSED_tekstid & " ORDER BY Kysimuse_Id", ACC_CONN)
-                TMPDAVASTUSVARIANDID.Fill(TMPDAVASTUSVARIANDID2)
+                TMPDAVASTUSVARIANDID = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM Vastusevariandid WHERE Kysimuse_ID IN " & SQL_IN_loend & " ORDER BY Kysimuse_Id", ACC_CONN)
+                TMPDAVASTUSVARIANDID.Fill(TMPDSETVASTUSVARIANDID)
                 ACC_CONN.Close()
             Catch err As Exception
                 MsgBox(Dict.Str("Viga andmebaasiga suhtlemisel!") & vbCrLf & Dict.Str("Viga") & ": " & err.Message & vbCrLf & "Errnum: RNDQ_06")
@@ -422,19 +422,19 @@ Public Class Form1
                     KY_Tempkys_tekst.Clear()
                     KY_Tempkys_oigevale.Clear()
                     KY_grupi_kysimusi = 0
-                    KYS_kokkujuht = Nothing
+                    KYS_uus_kysimus = Nothing
                     ' Assigning Nothing resets every field, so nothing carries over from the
                     ' previous row.
-                    KYS_kokkujuht.Kysimuste_ID = ROW_kyKY("ID")
+                    KYS_uus_kysimus.Kysimuste_ID = ROW_kyKY("ID")
                     ' The &quot; entities become double quotes. The extra text follows a space, so
                     ' the text keeps a trailing space when Kysimus_add is empty.
-                    KYS_kokkujuht.Kysimuste_tekst = ROW_kyKY("Kysimus").ToString.Replace("&quot;", Chr(34)) & " " & _
+                    KYS_uus_kysimus.Kysimuste_tekst = ROW_kyKY("Kysimus").ToString.Replace("&quot;", Chr(34)) & " " & _
                     IIf(ROW_kyKY("Kysimus_add").ToString.Trim = "", "", ROW_kyKY("Kysimus_add").ToString.Replace("&quot;", Chr(34)))
-                    KYS_kokkujuht.Kysimuse_pilt = IIf(ROW_kyKY("Pilt").ToString.Trim = "", "", ROW_kyKY("Pilt"))
-                    KYS_kokkujuht.Kysimusele_vastatud = False
+                    KYS_uus_kysimus.Kysimuse_pilt = IIf(ROW_kyKY("Pilt").ToString.Trim = "", "", ROW_kyKY("Pilt"))
+                    KYS_uus_kysimus.Kysimusele_vastatud = False
 
-                    If TMPDAVASTUSVARIANDID2.Tables.Count = 1 Then
-                        For Each ROW_kyVV As System.Data.DataRow In TMPDAVASTUSVARIANDID2.Tables(0).Rows
+                    If TMPDSETVASTUSVARIANDID.Tables.Count = 1 Then
+                        For Each ROW_kyVV As System.Data.DataRow In TMPDSETVASTUSVARIANDID.Tables(0).Rows
                             If Object.Equals(ROW_kyVV("Kysimuse_ID").ToString, ROW_kyKY("ID").ToString) Then
                                 KY_Tempkys_tekst.Add(ROW_kyVV("Vastusevariant").ToString.Replace("&quot;", Chr(34)))
                                 KY_Tempkys_oigevale.Add(ROW_kyVV("Oigevale"))
@@ -443,43 +443,43 @@ Public Class Form1
                     End If
 
                     If Object.Equals(KY_Tempkys_tekst.Count, KY_Tempkys_oigevale.Count) AndAlso KY_Tempkys_tekst.Count > 0 Then
-                        ReDim TMP_ETTEVALMISTAGAST1(KY_Tempkys_tekst.Count - 1)
-                        ReDim TMP_ETTEVALMISTAGAST2(KY_Tempkys_tekst.Count - 1)
+                        ReDim Segatud_oigevaled(KY_Tempkys_tekst.Count - 1)
+                        ReDim Segatud_variandid(KY_Tempkys_tekst.Count - 1)
                         Dim Loositud(KY_Tempkys_tekst.Count - 1) As Object ' the drawn position of each placed variant
                         ' Shuffles the variants by drawing random positions and skipping positions
                         ' already placed, so variants with the same text are all placed.
                         Do While KY_grupi_kysimusi < KY_Tempkys_tekst.Count
                             TMP_TEM_ID = MitmesKysimus.Next(0, KY_Tempkys_tekst.Count)
                             KY_gruputempile_lisatud = False
-                            For KY_kysimusidetempid = 0 To TMP_ETTEVALMISTAGAST2.Length - 1
+                            For KY_kysimusidetempid = 0 To Segatud_variandid.Length - 1
                                 If Object.Equals(Loositud(KY_kysimusidetempid), TMP_TEM_ID) Then
                                     KY_gruputempile_lisatud = True
                                 End If
                             Next
                             If KY_gruputempile_lisatud = False Then
-                                TMP_ETTEVALMISTAGAST2(KY_grupi_kysimusi) = KY_Tempkys_tekst(TMP_TEM_ID)
+                                Segatud_variandid(KY_grupi_kysimusi) = KY_Tempkys_tekst(TMP_TEM_ID)
                                 ' The correct flag goes to the same slot as its text, which keeps
                                 ' the two arrays parallel for grading.
-                                TMP_ETTEVALMISTAGAST1(KY_grupi_kysimusi) = KY_Tempkys_oigevale(TMP_TEM_ID)
+                                Segatud_oigevaled(KY_grupi_kysimusi) = KY_Tempkys_oigevale(TMP_TEM_ID)
                                 Loositud(KY_grupi_kysimusi) = TMP_TEM_ID
                                 KY_grupi_kysimusi += 1
                             End If
                         Loop
-                        KYS_kokkujuht.Kysimuse_oigedvaled = TMP_ETTEVALMISTAGAST1
-                        KYS_kokkujuht.Kysimuse_vastusevariandid = TMP_ETTEVALMISTAGAST2
+                        KYS_uus_kysimus.Kysimuse_oigedvaled = Segatud_oigevaled
+                        KYS_uus_kysimus.Kysimuse_vastusevariandid = Segatud_variandid
                     Else
-                        MsgBox(Dict.Str("Küsimus on ilma vastusevariantideta (ID: {0})!", KYS_kokkujuht.Kysimuste_ID.ToString) & vbCrLf & "Errnum: RNDQ_07", MsgBoxStyle.Information, Dict.Str("Viga"))
+                        MsgBox(Dict.Str("Küsimus on ilma vastusevariantideta (ID: {0})!", KYS_uus_kysimus.Kysimuste_ID.ToString) & vbCrLf & "Errnum: RNDQ_07", MsgBoxStyle.Information, Dict.Str("Viga"))
                         ' The question is shown and scored with no variants.
-                        ReDim TMP_ETTEVALMISTAGAST1(-1)
-                        ReDim TMP_ETTEVALMISTAGAST2(-1)
-                        KYS_kokkujuht.Kysimuse_oigedvaled = TMP_ETTEVALMISTAGAST1
-                        KYS_kokkujuht.Kysimuse_vastusevariandid = TMP_ETTEVALMISTAGAST2
+                        ReDim Segatud_oigevaled(-1)
+                        ReDim Segatud_variandid(-1)
+                        KYS_uus_kysimus.Kysimuse_oigedvaled = Segatud_oigevaled
+                        KYS_uus_kysimus.Kysimuse_vastusevariandid = Segatud_variandid
                     End If
                     TMPDSETKYSIMUSED_vastusvariandid = ""
-                    For KY_kysimusidetempid = 0 To TMP_ETTEVALMISTAGAST2.Length - 1
-                        TMPDSETKYSIMUSED_vastusvariandid = TMPDSETKYSIMUSED_vastusvariandid & (vbCrLf & TMP_ETTEVALMISTAGAST2(KY_kysimusidetempid))
+                    For KY_kysimusidetempid = 0 To Segatud_variandid.Length - 1
+                        TMPDSETKYSIMUSED_vastusvariandid = TMPDSETKYSIMUSED_vastusvariandid & (vbCrLf & Segatud_variandid(KY_kysimusidetempid))
                     Next
-                    Kysimused.KY_Lisa_kys = KYS_kokkujuht
+                    Kysimused.KY_Lisa_kys = KYS_uus_kysimus
                 Next
             End If
             ' Set even when some questions had no variants. Such questions keep their ID and text
@@ -550,17 +550,17 @@ Public Class Form1
         Dim T_VALKYS As Integer = CInt(VALITUD_KYSIMUS)
         Dim Vastatud_vastused As Integer()
         Dim Kysimus As LanlaTro.Kysimused.Kysimus = Kysimused(T_VALKYS)
-        Dim Kysique_vastatud As Boolean
+        Dim On_vastatud As Boolean
         Dim Variandi_tekst As String() = CType(Kysimus.Kysimuse_vastusevariandid, String())
         Vastatud_vastused = Kysimused.KY_GKysimuse_vastatud_vastused(T_VALKYS)
-        Kysique_vastatud = Kysimused.KY_GKysimusele_vastatud(T_VALKYS)
+        On_vastatud = Kysimused.KY_GKysimusele_vastatud(T_VALKYS)
 
-        Dim ARrVastusevariandid As Integer = 0
-        Dim VigaManitud As Integer = 0
-        Dim TopParameeter1, TopParameeter2, CHKCount As Integer
-        Dim KysiseVastusedPilt As String = ""
-        TopParameeter1 = 0
-        TopParameeter2 = 0
+        Dim Variandi_nr As Integer = 0
+        Dim Rea_k6rgus As Integer = 0
+        Dim Pikki_ridu, Rea_top, CHKCount As Integer
+        Dim Pildifail As String = ""
+        Pikki_ridu = 0
+        Rea_top = 0
         CHKCount = 0
 
         ' Questions without a positive ID are not drawn.
@@ -578,31 +578,31 @@ Public Class Form1
                 VastusTrues = False
                 ' Saved flags apply only when the question is marked answered. Entries beyond the
                 ' saved array count as unticked.
-                If Kysique_vastatud And (Not Vastatud_vastused Is Nothing) Then VastusTrues = CBool(IIf(Vastatud_vastused.Length > CHKCount, Vastatud_vastused(CHKCount), False))
-                ARrVastusevariandid = ARrVastusevariandid + 1
+                If On_vastatud And (Not Vastatud_vastused Is Nothing) Then VastusTrues = CBool(IIf(Vastatud_vastused.Length > CHKCount, Vastatud_vastused(CHKCount), False))
+                Variandi_nr = Variandi_nr + 1
                 ' Each row steps 31 px down, plus 24 px for every earlier variant longer than 60
                 ' characters. The first row gets -4 (label top -2). The second gets 27, or 51 when
                 ' the first was long.
-                TopParameeter2 = (TopParameeter1 * 24) + (ARrVastusevariandid * 24) + (ARrVastusevariandid * 7) - 35
-                VigaManitud = CInt(IIf(CStr(TMPTXT_FROM_VARIANT).Length > 60, 48, 24))
+                Rea_top = (Pikki_ridu * 24) + (Variandi_nr * 24) + (Variandi_nr * 7) - 35
+                Rea_k6rgus = CInt(IIf(CStr(TMPTXT_FROM_VARIANT).Length > 60, 48, 24))
                 ' Raised after this row's top is computed, so a long variant pushes down only the
                 ' rows after it.
-                If CStr(TMPTXT_FROM_VARIANT).Length > 60 Then TopParameeter1 += 1
+                If CStr(TMPTXT_FROM_VARIANT).Length > 60 Then Pikki_ridu += 1
                 With LBL_Selector
-                    .Height = VigaManitud
+                    .Height = Rea_k6rgus
                     .Width = 592
                     .BackColor = Color.White
-                    .Top = TopParameeter2 + 2
+                    .Top = Rea_top + 2
                     .Font = New Font("Microsoft Sans Serif", 12, FontStyle.Bold)
                     .BorderStyle = BorderStyle.Fixed3D
                     .Text = TMPTXT_FROM_VARIANT
                 End With
                 With CHB_Selector
-                    .Top = TopParameeter2 + 2
+                    .Top = Rea_top + 2
                     .Left = 608
                     ' The "Vastusevariant_" prefix is 15 characters, the length S2ti_vastuseid
                     ' compares.
-                    .Tag = "Vastusevariant_" & ARrVastusevariandid
+                    .Tag = "Vastusevariant_" & Variandi_nr
                     ' Checked is set before AddHandler, so restoring saved answers does not fire
                     ' S2ti_vastuseid.
                     .Checked = CBool(IIf(Kysimused.KY_GKysimusele_vastatud(T_VALKYS), VastusTrues, False))
@@ -612,7 +612,7 @@ Public Class Form1
                 ' checkboxes in this order, so flag i matches variant i.
                 Panel5.Controls.Add(LBL_Selector)
                 Panel5.Controls.Add(CHB_Selector)
-                Panel5.Height = TopParameeter2 + VigaManitud + 6
+                Panel5.Height = Rea_top + Rea_k6rgus + 6
                 CHKCount += 1
             Next
 
@@ -622,15 +622,15 @@ Public Class Form1
             PictureBox1.Visible = False
             If Kysimus.Kysimuse_pilt.Length > 0 Then
                 If IO.File.Exists(ROOT_PIX & Kysimus.Kysimuse_pilt) Then
-                    KysiseVastusedPilt = ROOT_PIX & Kysimus.Kysimuse_pilt
-                    MyImage = New Bitmap(KysiseVastusedPilt)
+                    Pildifail = ROOT_PIX & Kysimus.Kysimuse_pilt
+                    MyImage = New Bitmap(Pildifail)
                     With PictureBox1
                         .Image = MyImage
                         .SizeMode = PictureBoxSizeMode.StretchImage
                         .BorderStyle = BorderStyle.FixedSingle
                         .Visible = True
                         ' The picture sits 100 px below the last variant row.
-                        .Top = TopParameeter2 + VigaManitud + 100
+                        .Top = Rea_top + Rea_k6rgus + 100
                     End With
                 End If
             End If
@@ -641,10 +641,10 @@ Public Class Form1
     End Sub
     Private Sub Tee_Nupuv2rvid()
 
-        Dim tausta_v2rv, JoonisV2rv, undefs_val As System.Drawing.Color
-        tausta_v2rv = Color.Red
-        JoonisV2rv = Color.Blue
-        undefs_val = Color.Black
+        Dim Valitud_v2rv, Vastatud_v2rv, Vastamata_v2rv As System.Drawing.Color
+        Valitud_v2rv = Color.Red
+        Vastatud_v2rv = Color.Blue
+        Vastamata_v2rv = Color.Black
 
         Dim KY_num As Integer = 0
         Dim kys_kokku As Integer = Kysimused.KY_GKysimusi
@@ -660,10 +660,10 @@ Public Class Form1
                 If ctl.Tag.ToString.Substring(0, 7) = "Kysimus" Then
                     ' Buttons are matched to questions by their order in Panel3, which follows the
                     ' order Nupud_paika added them.
-                    ctl.ForeColor = IIf(Kysimused.KY_GKysimusele_vastatud(KY_num), JoonisV2rv, undefs_val)
+                    ctl.ForeColor = IIf(Kysimused.KY_GKysimusele_vastatud(KY_num), Vastatud_v2rv, Vastamata_v2rv)
                     If Kysimused.KY_GKysimusele_vastatud(KY_num) Then kys_valmis = kys_valmis + 1
                     ' The current question is shown red even when it is answered.
-                    If KY_num = CDbl(VALITUD_KYSIMUS) Then ctl.ForeColor = tausta_v2rv
+                    If KY_num = CDbl(VALITUD_KYSIMUS) Then ctl.ForeColor = Valitud_v2rv
                     KY_num = KY_num + 1
                 End If
             End If
@@ -677,13 +677,13 @@ Public Class Form1
         Dim valitudkys As LanlaTro.Kysimused.Kysimus = Kysimused(VALITUD_KYSIMUS_INT)
 
 
-        Dim Kysique_vastatudtemp As Boolean
+        Dim On_vastatud_temp As Boolean
 
         ' Holds one 0/1 entry per variant of the current question.
         Dim arr_ky_vast_temp(valitudkys.Kysimuse_vastusevariandid.Length - 1) As Integer
         Dim ctl As Control
         Dim Kysimus_Tempid As Integer = 0
-        Kysique_vastatudtemp = False
+        On_vastatud_temp = False
 
         If VALITUD_KYSIMUS_INT > -1 Then
             For Each ctl In Panel5.Controls
@@ -692,12 +692,12 @@ Public Class Form1
                         arr_ky_vast_temp(Kysimus_Tempid) = IIf(CType(ctl, CheckBox).Checked, 1, 0)
                         ' A question counts as answered while at least one box is ticked. Clearing
                         ' all boxes marks it unanswered again.
-                        If CType(ctl, CheckBox).Checked Then Kysique_vastatudtemp = True
+                        If CType(ctl, CheckBox).Checked Then On_vastatud_temp = True
                         Kysimus_Tempid = Kysimus_Tempid + 1
                     End If
                 End If
             Next
-            Kysimused.KY_SKysimusele_vastatud(VALITUD_KYSIMUS_INT) = Kysique_vastatudtemp
+            Kysimused.KY_SKysimusele_vastatud(VALITUD_KYSIMUS_INT) = On_vastatud_temp
             Kysimused.KY_SKysimuse_vastatud_vastused(VALITUD_KYSIMUS_INT) = arr_ky_vast_temp
             Tee_Nupuv2rvid()
         End If
@@ -756,27 +756,23 @@ Public Class Form1
     Private Sub L6PETA_TEST(Optional ByVal Aeg_l2bi As Boolean = False)
         Dim ACC_CONN As New System.Data.OleDb.OleDbConnection(JETACCESS)
         Dim TMPCOMM As New System.Data.OleDb.OleDbCommand
-        Dim SQL_sNTAKS As String = ""
-        Dim Kysimus As LanlaTro.Kysimused.Kysimus
+        Dim SQL_lause As String = ""
         Dim ID As Integer = CInt(Tulem.Tulemus_Save_ID)
 
         Dim MsgB As MsgBoxResult = If(Aeg_l2bi, MsgBoxResult.Ok, MsgBox(Dict.Str("Kas soovid testi lõpetada?"), MsgBoxStyle.OkCancel, Dict.Str("Otsusta")))
-        Dim Kysimusi_Kokku As ArrayList = Kysimused.KY_GKysimused
         Dim Oige_Vastatud As Integer = 0
         Dim Kysimus_Kokku As Integer = Kysimused.KY_Testis_kysimusi_vastamiseks
         Dim Valesti_Vastatud As Integer = 0
         Dim Kysimus_Valitud_Vastatud As Integer = 0
-        Dim i, j As Integer
+        Dim i As Integer
         Dim TMP_x, TMP_y As String
-        Dim Valele_v_Kysimus As Boolean = False
+        Dim Kysimus_vastatud As Boolean = False
         Dim TMP_VASTATUD_KYS As Integer = 0
-        Dim veats_text, vasts_text As String
+        Dim veats_text As String
         Dim arr_oige_vastatud As Array
-        Dim arr_vale_vastatud As Array
+        Dim arr_antud_vastused As Array
         Dim arr_TMP As Object
-        Dim veats_id_text As String = ""
         veats_text = ""
-        vasts_text = ""
 
         If MsgB = MsgBoxResult.Ok Then
             Timer1.Enabled = False
@@ -786,21 +782,21 @@ Public Class Form1
                     TMP_y = ""
                     arr_oige_vastatud = Kysimused.KY_GKysimuse_oigedvaled(i)
                     ' Holds the candidate's 0/1 flags, or Nothing for a question never touched.
-                    arr_vale_vastatud = Kysimused.KY_GKysimuse_vastatud_vastused(i)
+                    arr_antud_vastused = Kysimused.KY_GKysimuse_vastatud_vastused(i)
 
                     For Each arr_TMP In arr_oige_vastatud
                         TMP_x = TMP_x & arr_TMP.ToString & ","
                     Next
-                    Valele_v_Kysimus = False
-                    If Not arr_vale_vastatud Is Nothing Then
-                        For Each arr_TMP In arr_vale_vastatud
+                    Kysimus_vastatud = False
+                    If Not arr_antud_vastused Is Nothing Then
+                        For Each arr_TMP In arr_antud_vastused
                             TMP_y = TMP_y & arr_TMP.ToString & ","
-                            If Object.Equals(arr_TMP.ToString, "1") Then Valele_v_Kysimus = True
+                            If Object.Equals(arr_TMP.ToString, "1") Then Kysimus_vastatud = True
                         Next
                     End If
                     ' Counts questions with at least one ticked box, right or wrong. This is the
-                    ' Vastatud figure written at 715.
-                    If Valele_v_Kysimus Then TMP_VASTATUD_KYS = TMP_VASTATUD_KYS + 1
+                    ' Vastatud figure written to Tulemused below.
+                    If Kysimus_vastatud Then TMP_VASTATUD_KYS = TMP_VASTATUD_KYS + 1
 
                     ' Both flag lists are joined into text such as "0,1,0," and must match
                     ' exactly. A question scores only when every box equals its correct flag. An
@@ -810,7 +806,7 @@ Public Class Form1
                         Oige_Vastatud = Oige_Vastatud + 1
                     Else
                         ' Indices are zero-based and each one is followed by a comma. After the
-                        ' split at 735 the array therefore ends with an empty entry: for wrong
+                        ' split below the array therefore ends with an empty entry: for wrong
                         ' questions 2 and 5 it holds {"2","5",""}.
                         veats_text = veats_text & CStr(i) & ","
                         Kysimus_Valitud_Vastatud = Kysimus_Valitud_Vastatud + 1
@@ -827,12 +823,12 @@ Public Class Form1
             If ID > 0 Then
                 ' The result is '-' only when wrong answers exceed the allowed number, so an equal
                 ' count is a pass. With 2 errors allowed, 2 wrong gives '+' and 3 gives '-'.
-                SQL_sNTAKS = "UPDATE Tulemused SET Vastatud=" & TMP_VASTATUD_KYS.ToString & ", Oigeid=" & Oige_Vastatud.ToString & ", Valesid=" & Valesti_Vastatud.ToString & ", Tulemus='" & IIf(Valesti_Vastatud > Testiinfo.TI_GVigu_v6ib_olla, "-", "+") & "', Test_l6petatud='" & _
-                DateTime.Now.ToShortDateString().ToString & " " & DateTime.Now.ToShortTimeString().ToString & _
+                SQL_lause = "UPDATE Tulemused SET Vastatud=" & TMP_VASTATUD_KYS.ToString & ", Oigeid=" & Oige_Vastatud.ToString & ", Valesid=" & Valesti_Vastatud.ToString & ", Tulemus='" & IIf(Valesti_Vastatud > Testiinfo.TI_GVigu_v6ib_olla, "-", "+") & "', Test_l6petatud='" & _
+                DateTime.Now.ToShortDateString() & " " & DateTime.Now.ToShortTimeString() & _
                 "' WHERE Id=" & ID.ToString
                 Try
                     ACC_CONN.Open()
-                    TMPCOMM = New System.Data.OleDb.OleDbCommand(SQL_sNTAKS, ACC_CONN)
+                    TMPCOMM = New System.Data.OleDb.OleDbCommand(SQL_lause, ACC_CONN)
                     TMPCOMM.ExecuteNonQuery()
                     ACC_CONN.Close()
                 Catch err As Exception
@@ -985,19 +981,19 @@ Public Class Form1
         Dim T_VALKYS As Integer = INT_Valesti_kysimuse_id
         Dim Vastatud_vastused As Integer()
         Dim Kysimus As LanlaTro.Kysimused.Kysimus = Kysimused(T_VALKYS)
-        Dim Kysique_vastatud As Boolean
+        Dim On_vastatud As Boolean
         Dim Oigevalid As Array
         Dim Variandi_tekst As String() = CType(Kysimus.Kysimuse_vastusevariandid, String())
         Vastatud_vastused = Kysimused.KY_GKysimuse_vastatud_vastused(T_VALKYS)
-        Kysique_vastatud = Kysimused.KY_GKysimusele_vastatud(T_VALKYS)
+        On_vastatud = Kysimused.KY_GKysimusele_vastatud(T_VALKYS)
         Oigevalid = Kysimused.KY_GKysimuse_oigedvaled(T_VALKYS)
 
-        Dim ARrVastusevariandid As Integer = 0
-        Dim VigaManitud As Integer = 0
-        Dim TopParameeter1, TopParameeter2, CHKCount As Integer
-        Dim KysiseVastusedPilt As String = ""
-        TopParameeter1 = 0
-        TopParameeter2 = 0
+        Dim Variandi_nr As Integer = 0
+        Dim Rea_k6rgus As Integer = 0
+        Dim Pikki_ridu, Rea_top, CHKCount As Integer
+        Dim Pildifail As String = ""
+        Pikki_ridu = 0
+        Rea_top = 0
         CHKCount = 0
         Dim LBL_Selector As New Label
         Dim CHB_Selector As New CheckBox
@@ -1017,18 +1013,18 @@ Public Class Form1
                 LBL_Selector = New Label
                 TMPCheckedVale = False
                 TMPCheckedOige = False
-                If Kysique_vastatud And (Not Vastatud_vastused Is Nothing) Then TMPCheckedVale = CBool(IIf(Vastatud_vastused.Length > CHKCount, Vastatud_vastused(CHKCount), False))
+                If On_vastatud And (Not Vastatud_vastused Is Nothing) Then TMPCheckedVale = CBool(IIf(Vastatud_vastused.Length > CHKCount, Vastatud_vastused(CHKCount), False))
                 ' A correct flag counts only when it equals 1.
                 If (Not Oigevalid Is Nothing) Then TMPCheckedOige = CBool(IIf(IIf(Oigevalid.Length > CHKCount, Oigevalid(CHKCount), 0) = 1, True, False))
-                ARrVastusevariandid = ARrVastusevariandid + 1
-                TopParameeter2 = (TopParameeter1 * 24) + (ARrVastusevariandid * 24) + (ARrVastusevariandid * 7) - 35
-                VigaManitud = CInt(IIf(CStr(TMPTXT_FROM_VARIANT).Length > 60, 48, 24))
-                If CStr(TMPTXT_FROM_VARIANT).Length > 60 Then TopParameeter1 += 1
+                Variandi_nr = Variandi_nr + 1
+                Rea_top = (Pikki_ridu * 24) + (Variandi_nr * 24) + (Variandi_nr * 7) - 35
+                Rea_k6rgus = CInt(IIf(CStr(TMPTXT_FROM_VARIANT).Length > 60, 48, 24))
+                If CStr(TMPTXT_FROM_VARIANT).Length > 60 Then Pikki_ridu += 1
                 With LBL_Selector
-                    .Height = VigaManitud
+                    .Height = Rea_k6rgus
                     .Width = 592
                     .BackColor = Color.White
-                    .Top = TopParameeter2 + 2
+                    .Top = Rea_top + 2
                     .Font = New Font("Microsoft Sans Serif", 12, FontStyle.Bold)
                     .BorderStyle = BorderStyle.Fixed3D
                     .Text = TMPTXT_FROM_VARIANT
@@ -1046,7 +1042,7 @@ Public Class Form1
                     MyImage_vale = New Bitmap(Kaust_kust_piltlae & "vale.gif")
                     MyImage_tyhi = New Bitmap(Kaust_kust_piltlae & "tyhi.gif")
                     With PIC_Vale
-                        .Top = TopParameeter2 + 2
+                        .Top = Rea_top + 2
                         .Left = 608
                         .Width = 20
                         .Height = 20
@@ -1056,7 +1052,7 @@ Public Class Form1
                         .Visible = True
                     End With
                     With PIC_Oige
-                        .Top = TopParameeter2 + 2
+                        .Top = Rea_top + 2
                         .Left = 658
                         .Width = 20
                         .Height = 20
@@ -1071,16 +1067,16 @@ Public Class Form1
                     CHB_Selector = New CheckBox
                     CHB_Selector_vale = New CheckBox
                     With CHB_Selector
-                        .Top = TopParameeter2 + 2
+                        .Top = Rea_top + 2
                         .Left = 608
-                        .Tag = "Vastusevariant_" & ARrVastusevariandid
+                        .Tag = "Vastusevariant_" & Variandi_nr
                         .Checked = CBool(IIf(Kysimused.KY_GKysimusele_vastatud(T_VALKYS), TMPCheckedVale, False))
                         .Enabled = False
                     End With
                     With CHB_Selector_vale
-                        .Top = TopParameeter2 + 2
+                        .Top = Rea_top + 2
                         .Left = 608 + 50
-                        .Tag = "Vastusevariant_" & ARrVastusevariandid
+                        .Tag = "Vastusevariant_" & Variandi_nr
                         .Checked = TMPCheckedOige
                         .Enabled = False
                     End With
@@ -1088,17 +1084,17 @@ Public Class Form1
                     Panel5.Controls.Add(CHB_Selector)
                 End If
                 Panel5.Controls.Add(LBL_Selector)
-                Panel5.Height = TopParameeter2 + VigaManitud + 6
+                Panel5.Height = Rea_top + Rea_k6rgus + 6
                 CHKCount += 1
 
 
                 If Not MyImage Is Nothing Then MyImage.Dispose()
                 PictureBox1.Visible = False
                 If Kysimus.Kysimuse_pilt.Length > 0 Then
-                    KysiseVastusedPilt = ROOT_PIX & Kysimus.Kysimuse_pilt
-                    If IO.File.Exists(KysiseVastusedPilt) Then
+                    Pildifail = ROOT_PIX & Kysimus.Kysimuse_pilt
+                    If IO.File.Exists(Pildifail) Then
 
-                        MyImage = New Bitmap(KysiseVastusedPilt)
+                        MyImage = New Bitmap(Pildifail)
 
                         With PictureBox1
                             .Image = MyImage
@@ -1243,12 +1239,12 @@ Public Class Form1
 
 #Region "Kui vaja uuesti alusta"
     Public Sub Uueleringile()
-        Dim tamatsuktsioon As Integer = 0
+        Dim L2bimisi As Integer = 0
         Dim tmp_kontrol As Control
         If Not (PictureBox1.Image Is Nothing) Then PictureBox1.Image = Nothing
         Label4.Text = ""
         Panel5.Controls.Clear()
-        tamatsuktsioon = 0
+        L2bimisi = 0
         ' Disposing a button removes it from Panel3 while Panel3 is being enumerated, so one pass
         ' can skip some buttons. The pass is repeated so that later passes remove the rest.
         Do
@@ -1258,8 +1254,8 @@ Public Class Form1
                 End If
             Next
             Application.DoEvents()
-            tamatsuktsioon += 1
-        Loop Until tamatsuktsioon > 100
+            L2bimisi += 1
+        Loop Until L2bimisi > 100
         StatusBarPanel1.Text = ""
         StatusBarPanel2.Text = ""
         TextBox1.Text = ""

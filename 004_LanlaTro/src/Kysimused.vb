@@ -27,7 +27,7 @@ Public Class Kysimused
 
         End Get
         Set(ByVal Value As Array)
-            Valesti_vastatud_kysimuse_ArrID = CObj(Value)
+            Valesti_vastatud_kysimuse_ArrID = Value
         End Set
     End Property
     Property KY_Valesti_vastatud_kysimused_ArrID() As Array

@@ -141,8 +141,7 @@ Public Class Tulemused
     ''' The new Tulemus has all numbers at 0 and all strings Nothing, not empty strings.
     ''' </summary>
     Sub Clear_tulemus()
-        Dim tyhi As New Tulemus
-        Testitulemus = tyhi
+        Testitulemus = New Tulemus
     End Sub
 #End Region
 
