@@ -89,8 +89,7 @@ Public Class Form1
         Dim ClmID As Integer = 1
         Dim sKask As String = ""
         colRecord = Me.Testiinfo(Me.Testiinfo.TI_Valitud_grupi_arrID)
-        Dim VASTAJA As String = Dict.str("Vastaja: ") & Me.Testiinfo.TI_Isiku_nimi & " " & Me.Testiinfo.TI_Isikukood
-        StatusBarPanel2.Text = VASTAJA
+        StatusBarPanel2.Text = Dict.str("Vastaja: ") & Me.Testiinfo.TI_Isiku_nimi & " " & Me.Testiinfo.TI_Isikukood
         StatusBarPanel1.Text = Dict.str("Test: ") & colRecord.Nimi.ToString & "_" & LANG
         Random_kysvalik()
         StartLang()
@@ -167,10 +166,10 @@ Public Class Form1
     Private Sub Random_kysvalik()
         Dim Accessing As New OleDbConnection(JETACCESS)
         Dim da As New OleDbDataAdapter()
-        Dim Valiksystemid As New OleDbDataAdapter()
-        Dim Vasteks As New OleDbDataAdapter()
-        Dim Kysimus As New OleDbDataAdapter()
-        Dim Vastused As New OleDbDataAdapter()
+        Dim daQID As New OleDbDataAdapter()
+        Dim daVQ As New OleDbDataAdapter()
+        Dim daVS As New OleDbDataAdapter()
+        Dim daAVQ As New OleDbDataAdapter()
         Dim dsRecords As New DataSet
         Dim dsQID As New DataSet
         Dim dsVQ As New DataSet
@@ -243,11 +242,11 @@ Public Class Form1
             End If
             Try
                 Accessing.Open()
-                Vasteks = New OleDbDataAdapter(WhereCase & WhereInList & ")", Accessing)
-                Valiksystemid = New OleDbDataAdapter("SELECT * FROM Grupi_kysimused" & _
+                daVQ = New OleDbDataAdapter(WhereCase & WhereInList & ")", Accessing)
+                daQID = New OleDbDataAdapter("SELECT * FROM Grupi_kysimused" & _
                         " WHERE Grupi_Id IN " & WhereInList, Accessing)
-                Valiksystemid.Fill(dsQID)
-                Vasteks.Fill(dsVQ)
+                daQID.Fill(dsQID)
+                daVQ.Fill(dsVQ)
                 Accessing.Close()
             Catch ex As Exception
                 MsgBox(Dict.str("Viga andmebaasiga suhtlemisel!") & vbCrLf _
@@ -255,8 +254,8 @@ Public Class Form1
                    & "Errnum: RNDQ_02")
             Finally
                 If Accessing.State = ConnectionState.Closed = False Then Accessing.Close()
-                If Not Vasteks Is Nothing Then da = Nothing
-                If Not Valiksystemid Is Nothing Then Valiksystemid = Nothing
+                If Not daVQ Is Nothing Then da = Nothing
+                If Not daQID Is Nothing Then daQID = Nothing
             End Try
             ' Qid and Qvar are parallel lists. A question that sits in several groups is kept only
             ' once, under the first group row returned.
@@ -347,10 +346,10 @@ Public Class Form1
             ' Järgmiseks loetakse valitud küsimused ja nende vastusevariandid
             Try
                 Accessing.Open()
-                Kysimus = New OleDbDataAdapter("SELECT * FROM Kysimused WHERE Id IN " & WhereInList, Accessing)
-                Kysimus.Fill(dsVS)
-                Vastused = New OleDbDataAdapter("SELECT * FROM Vastusevariandid WHERE Kysimuse_ID IN " & WhereInList & " ORDER BY Kysimuse_Id", Accessing)
-                Vastused.Fill(dsAVQ)
+                daVS = New OleDbDataAdapter("SELECT * FROM Kysimused WHERE Id IN " & WhereInList, Accessing)
+                daVS.Fill(dsVS)
+                daAVQ = New OleDbDataAdapter("SELECT * FROM Vastusevariandid WHERE Kysimuse_ID IN " & WhereInList & " ORDER BY Kysimuse_Id", Accessing)
+                daAVQ.Fill(dsAVQ)
                 Accessing.Close()
             Catch ex As Exception
                 MsgBox(Dict.str("Viga andmebaasiga suhtlemisel!") & vbCrLf _
@@ -358,8 +357,8 @@ Public Class Form1
                    & "Errnum: RNDQ_06")
             Finally
                 If Accessing.State = ConnectionState.Closed = False Then Accessing.Close()
-                If Not Kysimus Is Nothing Then Kysimus = Nothing
-                If Not Vastused Is Nothing Then Vastused = Nothing
+                If Not daVS Is Nothing Then daVS = Nothing
+                If Not daAVQ Is Nothing Then daAVQ = Nothing
             End Try
             If dsVS.Tables.Count = 1 Then
                 For Each dataRow As DataRow In dsVS.Tables(0).Rows
@@ -558,9 +557,9 @@ Public Class Form1
         End If
     End Sub
     Private Sub Tee_Nupuv2rvid()
-        Dim Kas_tehtud As Color = Color.Red
-        Dim Kas_tehtud2 As Color = Color.Blue
-        Dim Kas_ei_ole As Color = Color.Black
+        Dim Valitud_v2rv As Color = Color.Red
+        Dim Vastatud_v2rv As Color = Color.Blue
+        Dim Vastamata_v2rv As Color = Color.Black
         Dim cnt As Integer = 0
         Dim vld As Integer = Kysimused.KY_GKysimusi
         Dim tot As Integer = 0
@@ -573,9 +572,9 @@ Public Class Form1
                     ' cnt follows the order of the BUT_ buttons in Panel3.Controls, which
                     ' Nupud_paika adds as question 1 to n. Red marks the current question, blue an
                     ' answered one and black an unanswered one.
-                    Elm.ForeColor = IIf(Kysimused.KY_GKysimusele_vastatud(cnt) = True, Kas_tehtud2, Kas_ei_ole)
+                    Elm.ForeColor = IIf(Kysimused.KY_GKysimusele_vastatud(cnt) = True, Vastatud_v2rv, Vastamata_v2rv)
                     If Kysimused.KY_GKysimusele_vastatud(cnt) = True Then tot += 1
-                    If cnt = VALITUD_KYSIMUS Then Elm.ForeColor = Kas_tehtud
+                    If cnt = VALITUD_KYSIMUS Then Elm.ForeColor = Valitud_v2rv
                     cnt += 1
                 End If
             End If
@@ -657,21 +656,20 @@ Public Class Form1
         Dim Msgtxt As MsgBoxResult
         ' Cancel leaves the test and the timer running unchanged.
         Msgtxt = If(Aeg_l2bi, MsgBoxResult.Ok, MsgBox(Dict.str("Kas soovid testi lõpetada?"), MsgBoxStyle.OkCancel, Dict.str("Otsusta")))
-        Dim Grupy As ArrayList = Kysimused.KY_GKysimused
-        Dim Eiko_pihta As Integer = 0
+        Dim Valede_arv As Integer = 0
         Dim OtsuteArv As Integer = 0
         Dim Q_total As Integer = Me.Kysimused.KY_Testis_kysimusi_vastamiseks
         Dim cnt1 As Integer = 0
         Dim int1 As Integer = 0
-        Dim reth As Boolean = False
+        Dim On_vastatud As Boolean = False
         Dim Otsutav_koosseis As Integer = 0
         Dim Vastatav_koosseis As String = ""
-        Dim GS_0tsused As Array
+        Dim GS_Otsused As Array
         Dim GS_Vastused As Array
         Dim Vastatav_otsus As String = ""
         Dim Vale_Ite_str As String = ""
         Dim elm1, elm2 ' objects
-        Dim INT_Vale As Integer = 0
+        Dim INT_Vastatud As Integer = 0
 
         If Msgtxt = MsgBoxResult.Ok Then
             Timer1.Enabled = False
@@ -680,24 +678,24 @@ Public Class Form1
                     ' Lahenduste kontrollimine
                     Vastatav_koosseis = ""
                     Vastatav_otsus = ""
-                    GS_0tsused = Kysimused.KY_GKysimuse_oigedvaled(cnt1)
+                    GS_Otsused = Kysimused.KY_GKysimuse_oigedvaled(cnt1)
                     GS_Vastused = Kysimused.KY_GKysimuse_vastatud_vastused(cnt1)
                     ' sama küsimuse ja sama vastuse puhul peab olema valik vale või õige
-                    For Each elm1 In GS_0tsused
+                    For Each elm1 In GS_Otsused
                         Vastatav_koosseis &= elm1.ToString & ","
                     Next
-                    reth = False ' KY vastatud kontrolliks ette
+                    On_vastatud = False ' KY vastatud kontrolliks ette
                     If Not GS_Vastused Is Nothing Then
                         For Each elm2 In GS_Vastused
                             Vastatav_otsus &= elm2.ToString & ","
                             If elm2.ToString = "1" Then
-                                reth = True ' Küsimusele on vastatud
+                                On_vastatud = True ' Küsimusele on vastatud
                             End If
                         Next
                     End If
                     ' This counts questions with at least one ticked box, not wrong ones. The
                     ' value is written to the Vastatud column.
-                    If reth = True Then INT_Vale += 1 ' loetelu jaoks
+                    If On_vastatud = True Then INT_Vastatud += 1 ' loetelu jaoks
 
                     ' A question counts as correct only when every option's 0/1 tick matches its
                     ' flag, e.g. "1,0,0," against "1,0,0,". An untouched question yields "" and so
@@ -713,14 +711,14 @@ Public Class Form1
                 Next
             End If
             ' Unanswered questions count as wrong here.
-            Eiko_pihta = Q_total - OtsuteArv
+            Valede_arv = Q_total - OtsuteArv
 
             ' Anonymous runs never saved a row, so nothing is updated for them.
             If Test_ID > 0 Then
-                sKask = "UPDATE Tulemused SET Vastatud=" & INT_Vale.ToString & ", Oigeid=" _
+                sKask = "UPDATE Tulemused SET Vastatud=" & INT_Vastatud.ToString & ", Oigeid=" _
                            & OtsuteArv.ToString & ", Valesid=" _
-                           & Eiko_pihta.ToString & ", Tulemus='" _
-                           & (IIf(Eiko_pihta > Me.Testiinfo.TI_GVigu_v6ib_olla, "-", "+")) & "', Test_l6petatud='" _
+                           & Valede_arv.ToString & ", Tulemus='" _
+                           & (IIf(Valede_arv > Me.Testiinfo.TI_GVigu_v6ib_olla, "-", "+")) & "', Test_l6petatud='" _
                            & Date.Now.ToShortDateString & " " & Date.Now.ToShortTimeString & "' WHERE Id=" & Test_ID.ToString
                 Try
                     Accessing.Open()
@@ -746,8 +744,8 @@ Public Class Form1
             ' 20 gives 90 and 17 of 24 gives 71.
             F_Testitulemused.TextBox3.Text = Math.Round((OtsuteArv * 100) / Q_total).ToString
             With F_Testitulemused.TextBox4
-                .Text = IIf(Eiko_pihta > Me.Testiinfo.TI_GVigu_v6ib_olla, Dict.str("Mittesooritatud"), Dict.str("Sooritatud"))
-                .ForeColor = IIf(Eiko_pihta > Me.Testiinfo.TI_GVigu_v6ib_olla, Color.Red, Color.Black)
+                .Text = IIf(Valede_arv > Me.Testiinfo.TI_GVigu_v6ib_olla, Dict.str("Mittesooritatud"), Dict.str("Sooritatud"))
+                .ForeColor = IIf(Valede_arv > Me.Testiinfo.TI_GVigu_v6ib_olla, Color.Red, Color.Black)
             End With
             F_Testitulemused.TextBox5.Text = Me.Testiinfo.TI_Kasutatud_minuteid.ToString & "m. " & Me.Testiinfo.TI_Kasutatud_sekundeid.ToString & "s."
             F_Testitulemused.TextBox6.Text = OtsuteArv.ToString
@@ -844,20 +842,20 @@ Public Class Form1
     Private Sub Valesti_Tagasi(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim counter As Integer
         Dim realto As Integer
-        Dim EKR As Array = Kysimused.KY_Valesti_vastatud_kysimused_ArrID
-        realto = EKR.Length
-        counter = Array.IndexOf(EKR, INT_Valesti_kysimuse_id.ToString)
+        Dim tot As Array = Kysimused.KY_Valesti_vastatud_kysimused_ArrID
+        realto = tot.Length
+        counter = Array.IndexOf(tot, INT_Valesti_kysimuse_id.ToString)
         If counter = -1 Then
             counter = 0
         End If
         Application.DoEvents()
-        If EKR.Length > 0 Then
+        If tot.Length > 0 Then
             If counter - 1 >= 0 Then
-                INT_Valesti_kysimuse_id = EKR(counter - 1)
+                INT_Valesti_kysimuse_id = tot(counter - 1)
             Else
                 ' Length - 2 skips the trailing empty element and lands on the last real entry, so
                 ' stepping back from the first wrong question wraps to the last one.
-                INT_Valesti_kysimuse_id = EKR(EKR.Length - 2)
+                INT_Valesti_kysimuse_id = tot(tot.Length - 2)
             End If
         End If
         Valesti_n2itakysimust()
@@ -872,9 +870,9 @@ Public Class Form1
 
         Dim tot As Integer = 0
         Dim pix As Integer = 0
-        Dim Idx As Integer = 0
+        Dim cnt As Integer = 0
         Dim TopL As Integer = 0
-        Dim TopL2 As Integer = 0 ' vastusevariandi järk
+        Dim Idx As Integer = 0 ' vastusevariandi järk
         Dim Piltfile As String = ""
         Dim lbl1 As New Label
         Dim Box1 As New CheckBox
@@ -896,16 +894,16 @@ Public Class Form1
                 Antud = False
                 Oigvale = False
                 If Myansbln = True And Myansws Is Nothing = False Then
-                    Antud = IIf(Myansws.Length > TopL2, Myansws(TopL2), False)
+                    Antud = IIf(Myansws.Length > Idx, Myansws(Idx), False)
                 End If
                 If Not Myansweri Is Nothing Then
                     ' An option counts as correct only when its flag equals 1.
-                    Oigvale = IIf(IIf(Myansweri.Length > TopL2, Myansweri(TopL2), 0) = 1, True, False)
+                    Oigvale = IIf(IIf(Myansweri.Length > Idx, Myansweri(Idx), 0) = 1, True, False)
                 End If
                 tot += 1
-                TopL = (Idx * 24) + tot * 24 + tot * 7 - 35
+                TopL = (cnt * 24) + tot * 24 + tot * 7 - 35
                 pix = IIf(itm.ToString.Length > 60, 48, 24)
-                If itm.ToString.Length > 60 Then Idx += 1
+                If itm.ToString.Length > 60 Then cnt += 1
                 With lbl1
                     .Height = pix
                     .Width = 592
@@ -969,7 +967,7 @@ Public Class Form1
                 End If
                 Panel5.Controls.Add(lbl1)
                 Panel5.Height = (TopL) + pix + 6
-                TopL2 += 1
+                Idx += 1
                 If MyImage Is Nothing = False Then MyImage.Dispose()
                 PictureBox1.Visible = False
                 If Mycase.Kysimuse_pilt.Length > 0 Then
@@ -1001,8 +999,8 @@ Public Class Form1
         Dim ConfLine As String = ""
         Dim ConfLine2 As String = ""
         Dim bConf As Boolean = False
-        Dim NO_DB_PATH As Boolean = False
-        Dim NO_PIX_PATH As Boolean = False
+        Dim DB_PATH_FOUND As Boolean = False
+        Dim PIX_PATH_FOUND As Boolean = False
         Dim LITRFY As String = ""
         Dim ConfParam() As String
         Dim DBPath As String = "TESTS_Database_Directory"
@@ -1029,19 +1027,18 @@ Public Class Form1
                             bConf = True
                             If ConfParam(0).ToString.Trim = DBPath Then
                                 Db_Location = ConfParam(1).ToString.Trim & "/"
-                                NO_DB_PATH = True
+                                DB_PATH_FOUND = True
                             End If
                             If ConfParam(0).ToString.Trim = PixPath Then
                                 Pix_Location = ConfParam(1).ToString.Trim & "/"
-                                NO_PIX_PATH = True
+                                PIX_PATH_FOUND = True
                             End If
                         End If
                     End If
                 Loop
                 ST1.Close()
-                ' Once any key=value line is present, both directory keys are required. NO_DB_PATH
-                ' and NO_PIX_PATH become True when their key was found.
-                If bConf = True And (NO_DB_PATH = False Or NO_PIX_PATH = False) Then
+                ' Once any key=value line is present, both directory keys are required.
+                If bConf = True And (DB_PATH_FOUND = False Or PIX_PATH_FOUND = False) Then
                     MsgBox(Dict.str("GETA_01") & vbCrLf & "Errnum: GETA_01", MsgBoxStyle.Critical, Dict.str("Viga"))
                     End
                 End If
