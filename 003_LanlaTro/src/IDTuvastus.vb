@@ -60,7 +60,6 @@ Public Class IDTuvastus
     End Sub
     'Loob testi ID kaardiga
     Private Sub Loo_IDTuvastus()
-        Dim ID_share As Integer = 0
         Dim Nupu_Asukoht_X_pos As Integer = 56
         Dim Nupu_Asukoht_Y_pos As Integer = 136
         Dim Nupp_asukoht_X As Integer = 0
@@ -140,12 +139,12 @@ Public Class IDTuvastus
             .Size = New System.Drawing.Size(112, 32)
             .Text = MyParent.Dict.str("Kinnita")
         End With
-        For Each Esimene As String In Numbrilaud
+        For Each Klahv As String In Numbrilaud
             Dim nupp As New Button
             With nupp
                 .Size = New System.Drawing.Size(80, 32)
                 .Location = New System.Drawing.Point(Nupu_Asukoht_X_pos + Nupp_asukoht_X * 88, Nupu_Asukoht_Y_pos + Nupp_asukoht_Y * 32)
-                .Text = Esimene
+                .Text = Klahv
                 .Tag = "Nupp_" + Numbriklahvid.ToString
                 Nupp_asukoht_X = Nupp_asukoht_X + 1
                 If Nupp_asukoht_X = 3 Then
@@ -493,14 +492,14 @@ Public Class IDTuvastus
     Private Sub Keelevahetus_RBClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim keel As String
         Dim keelmuutujate_db() As String = MyParent.Dict.Dict_langs
-        Dim keel1 As Boolean = False
+        Dim Lubatud As Boolean = False
 
         For Each keel In keelmuutujate_db
             If Equals(keel, sender.tag.ToString) Then
-                keel1 = True
+                Lubatud = True
             End If
         Next
-        If keel1 = True Then
+        If Lubatud = True Then
             MyParent.LANG = sender.tag.ToString
             MyParent.Dict.Lang = MyParent.LANG
             ' Rebuilding creates new radios with their own AddHandler calls; the old ones go away
@@ -695,21 +694,21 @@ Public Class IDTuvastus
         ' Tables.Count is 1 only if Fill ran. After a connection or query error the DataSet has no
         ' tables, Pileteid stays 0, and the branch below ends the program.
         If MyDs.Tables.Count = 1 Then
-            For Each bb As DataRow In MyDs.Tables(0).Rows
+            For Each rida As DataRow In MyDs.Tables(0).Rows
                 ' Each ticket row is packed into one pipe-separated string in this order: name,
                 ' description, question count, allowed mistakes, minutes, ID. Entries are read
                 ' back below by index 0 to Pileteid - 1, one per row packed here, in row order.
-                MyParent.Testiinfo.STI_Grupid = bb.Item("Pileti_nimi").ToString & "|" & bb.Item("Pileti_kirjeldus").ToString & "|" & bb.Item("Kysimusi").ToString & "|" & bb.Item("Vigu_v6ib_olla").ToString & "|" & bb.Item("Aega_minutites").ToString & "|" & bb.Item("ID")
+                MyParent.Testiinfo.STI_Grupid = rida.Item("Pileti_nimi").ToString & "|" & rida.Item("Pileti_kirjeldus").ToString & "|" & rida.Item("Kysimusi").ToString & "|" & rida.Item("Vigu_v6ib_olla").ToString & "|" & rida.Item("Aega_minutites").ToString & "|" & rida.Item("ID")
                 Pileteid = Pileteid + 1
             Next
 
         End If
         If Pileteid > 0 Then
-            Dim asd As Testiinfo.Pilet
-            Dim asdf As Integer
-            For asdf = 0 To Pileteid - 1
-                asd = MyParent.Testiinfo(asdf)
-                Kysimustegrupivalik.Items.Add(asd.Nimi & " (" & MyParent.Dict.str("kuni {0} küsimust", asd.Kysimusi.ToString) & ")")
+            Dim Pilet As Testiinfo.Pilet
+            Dim i As Integer
+            For i = 0 To Pileteid - 1
+                Pilet = MyParent.Testiinfo(i)
+                Kysimustegrupivalik.Items.Add(Pilet.Nimi & " (" & MyParent.Dict.str("kuni {0} küsimust", Pilet.Kysimusi.ToString) & ")")
             Next
             ' Setting SelectedIndex from -1 to 0 raises SelectedIndexChanged, so
             ' Muuda_kysimusete_arv runs here and overwrites Kysse and Kell with the first ticket's
@@ -730,14 +729,14 @@ Public Class IDTuvastus
     ''' </summary>
     Private Sub Muuda_kysimusete_arv(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Kysimustegrupivalik.SelectedIndexChanged
         If Kysimustegrupivalik.SelectedIndex >= 0 Then
-            Dim asd As Testiinfo.Pilet = MyParent.Testiinfo(Kysimustegrupivalik.SelectedIndex)
+            Dim Pilet As Testiinfo.Pilet = MyParent.Testiinfo(Kysimustegrupivalik.SelectedIndex)
             MyParent.Testiinfo.TI_Valitud_grupi_arrID = Kysimustegrupivalik.SelectedIndex
-            MyParent.Tulem.Tulemus_Pileti_nimi = asd.Nimi
-            MyParent.Tulem.Tulemus_Kysimusi = asd.Kysimusi
-            MyParent.Testiinfo.TI_GVigu_v6ib_olla = asd.Viguvoibolla
-            MyParent.Testiinfo.TI_Testi_aeg = asd.Aegaminutites
-            Kysse.Text = asd.Kysimusi.ToString
-            Kell.Text = asd.Aegaminutites.ToString
+            MyParent.Tulem.Tulemus_Pileti_nimi = Pilet.Nimi
+            MyParent.Tulem.Tulemus_Kysimusi = Pilet.Kysimusi
+            MyParent.Testiinfo.TI_GVigu_v6ib_olla = Pilet.Viguvoibolla
+            MyParent.Testiinfo.TI_Testi_aeg = Pilet.Aegaminutites
+            Kysse.Text = Pilet.Kysimusi.ToString
+            Kell.Text = Pilet.Aegaminutites.ToString
         End If
     End Sub
 

@@ -128,7 +128,7 @@ Public Class IDTuvastus
             .Text = MyParent.Dict.get_str("Kinnita")
         End With
         'Numbriväli nupud
-        For Each NuupuNimi As Object In Nupud
+        For Each NupuNimi As Object In Nupud
             Dim UusNupp As Button = New Button
             With UusNupp
                 .Size = New Size(80, 32)
@@ -136,7 +136,7 @@ Public Class IDTuvastus
                 ' (index 4) lands at column 1, row 1, which is (144, 168), and "<==" lands at
                 ' (232, 232).
                 .Location = New Point(56 + KirjeLugeja * 88, 136 + ReaLugeja * 32)
-                .Text = NuupuNimi
+                .Text = NupuNimi
                 ' The tags run from Nupp_1 to Nupp_12. Vormista_isikukood checks only the "Nupp_"
                 ' prefix.
                 .Tag = "Nupp_" + NupuNumber.ToString
@@ -645,7 +645,7 @@ Public Class IDTuvastus
             .TabIndex = 29
             .Text = ""
             .Font = New Font("Microsoft Sans Serif", 9.75, FontStyle.Bold, GraphicsUnit.Point, CType(186, Byte))
-            .BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
+            .BackColor = System.Drawing.Color.FromArgb(224, 224, 224)
         End With
 
         With Kell
@@ -658,7 +658,7 @@ Public Class IDTuvastus
             ' minutes.
             .Text = MyParent.Testiinfo.TI_Testi_aeg.ToString
             .Font = New Font("Microsoft Sans Serif", 9.75, FontStyle.Bold, GraphicsUnit.Point, CType(186, Byte))
-            .backcolor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
+            .backcolor = System.Drawing.Color.FromArgb(224, 224, 224)
             .BorderStyle = BorderStyle.None
         End With
 
@@ -673,7 +673,7 @@ Public Class IDTuvastus
             .MaxLength = 2
             .Text = MyParent.Testiinfo.TI_Testi_kysimusi.ToString
             .Font = New Font("Microsoft Sans Serif", 9.75, FontStyle.Bold, GraphicsUnit.Point, CType(186, Byte))
-            .backcolor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
+            .backcolor = System.Drawing.Color.FromArgb(224, 224, 224)
             .BorderStyle = BorderStyle.None
         End With
         Me.Text = MyParent.Dict.get_str("Testi alustamine")
@@ -735,13 +735,13 @@ Public Class IDTuvastus
         ' the message.
         If Read > 0 Then
 
-            Dim y As Object
+            Dim Pilet As Object
             For x As Integer = 0 To Read - 1
-                y = MyParent.Testiinfo.Item(x)
-                ' y is late-bound, so nimi and kysimusi are resolved at run time. An entry reads
+                Pilet = MyParent.Testiinfo.Item(x)
+                ' Pilet is late-bound, so nimi and kysimusi are resolved at run time. An entry reads
                 ' as the name followed by the question limit in parentheses.
-                Kysimustegrupivalik.Items.Add(y.nimi & _
-                                                   " (" & MyParent.Dict.get_str("kuni {0} küsimust", y.kysimusi.ToString) & ")")
+                Kysimustegrupivalik.Items.Add(Pilet.nimi & _
+                                                   " (" & MyParent.Dict.get_str("kuni {0} küsimust", Pilet.kysimusi.ToString) & ")")
             Next
 
             ' Setting SelectedIndex raises SelectedIndexChanged, which writes the first ticket's
@@ -764,15 +764,15 @@ Public Class IDTuvastus
     Private Sub Muuda_kysimusete_arv(ByVal sender As Object, ByVal e As System.EventArgs) Handles Kysimustegrupivalik.SelectedIndexChanged
         'teha valimise järgi muudatused testi parameetrites
         If Kysimustegrupivalik.SelectedIndex >= 0 Then
-            Dim vastaja As Object
-            vastaja = MyParent.Testiinfo.Item(Kysimustegrupivalik.SelectedIndex)
+            Dim Pilet As Object
+            Pilet = MyParent.Testiinfo.Item(Kysimustegrupivalik.SelectedIndex)
             MyParent.Testiinfo.TI_Valitud_grupi_arrID = Kysimustegrupivalik.SelectedIndex
-            MyParent.Tulem.Tulemus_Pileti_nimi = vastaja.nimi
-            MyParent.Tulem.Tulemus_Kysimusi = vastaja.kysimusi
-            MyParent.Testiinfo.TI_GVigu_v6ib_olla = vastaja.Viguvoibolla
-            MyParent.Testiinfo.TI_Testi_aeg = vastaja.Aegaminutites
-            Kysse.Text = vastaja.kysimusi.ToString
-            Kell.Text = vastaja.aegaminutites.ToString
+            MyParent.Tulem.Tulemus_Pileti_nimi = Pilet.nimi
+            MyParent.Tulem.Tulemus_Kysimusi = Pilet.kysimusi
+            MyParent.Testiinfo.TI_GVigu_v6ib_olla = Pilet.Viguvoibolla
+            MyParent.Testiinfo.TI_Testi_aeg = Pilet.Aegaminutites
+            Kysse.Text = Pilet.kysimusi.ToString
+            Kell.Text = Pilet.aegaminutites.ToString
         End If
     End Sub
 
@@ -838,19 +838,19 @@ Public Class IDTuvastus
         'Kontrollib sisestatud ajalimiiti ja küsimuste arvu ning alustab testi
 
         Dim Sisest_1, Sisest_2, i, Kokku_Kysimusi As Integer
-        Dim Sisu As Object
+        Dim Pilet As Object
         Sisest_1 = 0
         Sisest_2 = 0
 
         ' This index is the one stored by Muuda_kysimusete_arv when the selection changed.
         i = MyParent.Testiinfo.TI_Valitud_grupi_arrID
-        Sisu = MyParent.Testiinfo.Item(i)
+        Pilet = MyParent.Testiinfo.Item(i)
         Kokku_Kysimusi = MyParent.Testiinfo.TI_Grupi_kysimusi(i)
 
-        MyParent.Tulem.Tulemus_Pileti_Id = Sisu.id
+        MyParent.Tulem.Tulemus_Pileti_Id = Pilet.id
         MyParent.Kysimused.KY_Testis_kysimusi_vastamiseks = Kokku_Kysimusi
-        MyParent.Testiinfo.TI_GVigu_v6ib_olla = CInt(Sisu.Viguvoibolla)
-        MyParent.Testiinfo.TI_Testi_aeg = Sisu.Aegaminutites
+        MyParent.Testiinfo.TI_GVigu_v6ib_olla = CInt(Pilet.Viguvoibolla)
+        MyParent.Testiinfo.TI_Testi_aeg = Pilet.Aegaminutites
 
         Try
             ' Assigning the trimmed string to an Integer converts it implicitly. Empty or
@@ -888,7 +888,7 @@ Public Class IDTuvastus
 
         ' The form is closed before the parent starts the test. A ticket ID of 0 or less keeps the
         ' dialog open.
-        If (CInt(Sisu.id) > 0) Then
+        If (CInt(Pilet.id) > 0) Then
             Me.Close()
             MyParent.ALUSTA_TESTI()
         Else
