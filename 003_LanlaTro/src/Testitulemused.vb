@@ -39,13 +39,12 @@ Public Class Testitulemused
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
-        Dim Kylistamine As New ListView
+        Dim Loetelu As New ListView
         Dim i As Integer = MyParent.Kysimused.KY_Testis_kysimusi_vastamiseks
         Dim ktest As String = ""
         Dim kvastanud As String = ""
         Dim WorkArray As Array
         Dim WorkVastused As Array
-        Dim Parempoolne_piltElement As New System.Windows.Forms.PictureBox
         Dim str_PildifailiNimi As String = ""
 
         '*Põhiaken initialiseerimine
@@ -53,7 +52,7 @@ Public Class Testitulemused
         BUT_THE_END = New Button
         PIX_Pilt = New System.Windows.Forms.PictureBox
         ' Removes the designer's labels, text boxes and buttons, so Button1 cannot be clicked
-        ' again. N2ita_vasutsed later finds the list as the only ListView in Controls.
+        ' again. N2ita_vastuseid later finds the list as the only ListView in Controls.
         Me.Controls.Clear()
         Me.Height = 500
         Me.Width = 450
@@ -72,7 +71,7 @@ Public Class Testitulemused
 
         str_PildifailiNimi = MyParent.ROOT_BIN + "logo.jpg"
         If File.Exists(str_PildifailiNimi) Then
-            MyImage = CType(New Bitmap(str_PildifailiNimi), Bitmap)
+            MyImage = New Bitmap(str_PildifailiNimi)
             PIX_Pilt.Image = MyImage
         End If
 
@@ -96,7 +95,7 @@ Public Class Testitulemused
         End With
 
         'salvesta välja näitamise keskkond
-        With Kylistamine
+        With Loetelu
             .MultiSelect = False
             .Height = 440
             .Top = 10
@@ -145,14 +144,14 @@ Public Class Testitulemused
             ' counts as wrong. With no answers the string is "", which matches only when the
             ' correct array is empty.
             If Object.Equals(ktest, kvastanud) Then
-                With Kylistamine.Items.Add(New ListViewItem(MyParent.Dict.str("Küsimus Nr. ") + (B + 1).ToString))
+                With Loetelu.Items.Add(New ListViewItem(MyParent.Dict.str("Küsimus Nr. ") + (B + 1).ToString))
                     .SubItems.Add("Õige")
                     ' A correct answer is shown as 2 points and a wrong one as 0.
                     .SubItems.Add("2")
                     .Tag = "Rida_" + B.ToString
                 End With
             Else
-                With Kylistamine.Items.Add(New ListViewItem(MyParent.Dict.str("Küsimus Nr. ") + (B + 1).ToString))
+                With Loetelu.Items.Add(New ListViewItem(MyParent.Dict.str("Küsimus Nr. ") + (B + 1).ToString))
                     .SubItems.Add("Vale")
                     .SubItems.Add("0")
                     .Tag = "Rida_" + B.ToString
@@ -163,23 +162,23 @@ Public Class Testitulemused
         'Nuppude clickide nõusolekud kutsumaks välja vastava Subi
 
         AddHandler BUT_THE_END.Click, AddressOf Me.THE_END
-        AddHandler BUT_Vastused.Click, AddressOf Me.N2ita_vasutsed
+        AddHandler BUT_Vastused.Click, AddressOf Me.N2ita_vastuseid
 
-        Me.Controls.Add(Kylistamine)
+        Me.Controls.Add(Loetelu)
         Me.Controls.Add(BUT_Vastused)
         Me.Controls.Add(BUT_THE_END)
         Me.Controls.Add(PIX_Pilt)
 
     End Sub
 
-    Private Sub N2ita_vasutsed(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub N2ita_vastuseid(ByVal sender As System.Object, ByVal e As System.EventArgs)
         'kirjeldus : otsib üles kasutaja poolt märgitud rea ja jätab salvestab vastuse järjenumbri
 
         Dim J As Integer = 0
         Dim Rida As Integer
         Dim Ctrl As Control
         Dim MyList As ListView
-        Dim j1 As String = ""
+        Dim Tag_tekst As String = ""
         Dim str_siin As String = ""
 
         For Each Ctrl In Controls
@@ -187,11 +186,11 @@ Public Class Testitulemused
                 MyList = CType(Ctrl, ListView)
                 For Rida = 0 To MyList.Items.Count - 1
                     If MyList.Items(Rida).Selected Then
-                        j1 = CType(CType(Ctrl, ListView).Items(Rida).Tag, String)
+                        Tag_tekst = CType(MyList.Items(Rida).Tag, String)
                         Try
                             ' This strips the five-character "Rida_" prefix set on each row's Tag.
                             ' For example, "Rida_12" becomes 12.
-                            str_siin = j1.Substring(5, j1.ToString.Length - 5)
+                            str_siin = Tag_tekst.Substring(5, Tag_tekst.Length - 5)
                             J = CInt(str_siin)
                         Catch ex As Exception
                             MsgBox(ex.ToString)

@@ -34,12 +34,10 @@ Public Class Testitulemused
         Dim NO_Arr As Array
         Dim Coll_Answer As Array
         Dim O_Answr, R_answer As Object
-        Dim MyPix1 As New PictureBox
         NumberOfQuestions = MyParent.Kysimused.KY_Testis_kysimusi_vastamiseks
         Dim T2ht_string As String = ""
         Dim T2ht_string2 As String = ""
-        Dim vastus_string2 As String
-        Dim vastus_string As String = ""
+        Dim Logo_fail As String = ""
         ' New buttons are made on each call, so the AddHandler calls below never stack a second
         ' handler on one button.
         BUT_Vastused = New System.Windows.Forms.Button
@@ -62,10 +60,10 @@ Public Class Testitulemused
             .TabStop = False
         End With
         ' Picture 2
-        vastus_string = MyParent.ROOT_BIN & "logo.jpg"
+        Logo_fail = MyParent.ROOT_BIN & "logo.jpg"
         ' Without the logo file, the picture box stays empty.
-        If System.IO.File.Exists(vastus_string) Then
-            MyImage = New Bitmap(vastus_string)
+        If System.IO.File.Exists(Logo_fail) Then
+            MyImage = New Bitmap(Logo_fail)
             PIX_Pilt.Image = MyImage
         End If
         'Nupp 3
@@ -133,7 +131,7 @@ Public Class Testitulemused
                 ' Each right answer is worth 2 points and each wrong one 0.
                 MyA_ListItems.SubItems.Add("2")
                 ' The tag holds the zero-based index after the five-character "Rida_" prefix.
-                ' N2ita_vasutsed cuts at position 5, so the prefix length must stay as it is. For
+                ' N2ita_vastuseid cuts at position 5, so the prefix length must stay as it is. For
                 ' example, "Rida_12" is the row labelled question 13.
                 MyA_ListItems.Tag = "Rida_" & (i).ToString
             Else
@@ -144,7 +142,7 @@ Public Class Testitulemused
             End If
         Next
         AddHandler BUT_THE_END.Click, AddressOf THE_END
-        AddHandler BUT_Vastused.Click, AddressOf N2ita_vasutsed
+        AddHandler BUT_Vastused.Click, AddressOf N2ita_vastuseid
         Me.Controls.Add(MyListView)
         Me.Controls.Add(BUT_Vastused)
         Me.Controls.Add(BUT_THE_END)
@@ -152,23 +150,21 @@ Public Class Testitulemused
 
     End Sub
 
-    Private Sub N2ita_vasutsed(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim cou As Integer = 0
-        Dim v_part As Boolean
+    Private Sub N2ita_vastuseid(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim Kysimuse_indeks As Integer = 0
         Dim tag_string As String = ""
         Dim kysimus_nr As String = ""
-        ' If no row is selected, cou stays 0 and question 0 is opened. Exit For leaves only the
-        ' row loop.
+        ' If no row is selected, Kysimuse_indeks stays 0 and question 0 is opened. Exit For leaves
+        ' only the row loop.
         For Each ctl As Control In Me.Controls
             If TypeOf ctl Is ListView Then
-                For i As Long = 0 To CType(ctl, ListView).Items.Count - 1
-                    v_part = CType(ctl, ListView).Items(CInt(i)).Selected
-                    If v_part Then
-                        tag_string = CStr(CType(ctl, ListView).Items(CInt(i)).Tag)
+                For i As Integer = 0 To CType(ctl, ListView).Items.Count - 1
+                    If CType(ctl, ListView).Items(i).Selected Then
+                        tag_string = CStr(CType(ctl, ListView).Items(i).Tag)
                         Try
                             ' This strips the "Rida_" prefix, so "Rida_7" gives 7.
-                            kysimus_nr = tag_string.Substring(5, tag_string.ToString.Length - 5)
-                            cou = CInt(kysimus_nr)
+                            kysimus_nr = tag_string.Substring(5, tag_string.Length - 5)
+                            Kysimuse_indeks = CInt(kysimus_nr)
                         Catch de As Exception
                             MsgBox(de.ToString)
                         End Try
@@ -178,7 +174,7 @@ Public Class Testitulemused
             End If
         Next
         Me.Close()
-        MyParent.ALUSTA_Valesti(cou)
+        MyParent.ALUSTA_Valesti(Kysimuse_indeks)
     End Sub
 
 
