@@ -100,10 +100,10 @@ Public Class Form1
         Dim Myconnect As New OleDbConnection(JETACCESS)
         Dim Mydataset As New DataSet
         Dim Mydataadapter As New OleDbDataAdapter
-        Dim Kysimused As String = ""
+        Dim Kohat2itjad As String = ""
         Dim Keeled As New List(Of String)
         Dim okcheck As Boolean = False
-        Dim ArvutiID As String = ""
+        Dim EelmineID As String = ""
         Dim KOK As Integer = 0
         Dim Grupid As Integer = 0
         Dim Piletid As Integer = 0
@@ -117,7 +117,7 @@ Public Class Form1
                 ' Adds one positional OLE DB placeholder per checked language, e.g. two languages
                 ' give "?,?". The same string is reused in all three queries, and each query must
                 ' get exactly one AddWithValue per entry of Keeled, in the same order.
-                Kysimused = Kysimused & IIf(Kysimused.Length > 0, ",?", "?")
+                Kohat2itjad = Kohat2itjad & IIf(Kohat2itjad.Length > 0, ",?", "?")
                 Keeled.Add(chk.Name.Substring(4, chk.Name.Length - 4))
             End If
         Next
@@ -165,7 +165,7 @@ Public Class Form1
                         ' still returns one row. KID is aliased because * returns an ID column
                         ' from both tables. Ordering by Lang and ID keeps all rows of one question
                         ' next to each other, which the grouping loop below depends on.
-                        Mydataadapter = New OleDbDataAdapter("SELECT Kysimused.ID AS KID,* FROM (Kysimused) LEFT JOIN Vastusevariandid ON Kysimused.ID=Vastusevariandid.Kysimuse_ID WHERE Kysimused.Lang IN (" & Kysimused & ") ORDER BY Kysimused.Lang,Kysimused.ID", Myconnect)
+                        Mydataadapter = New OleDbDataAdapter("SELECT Kysimused.ID AS KID,* FROM (Kysimused) LEFT JOIN Vastusevariandid ON Kysimused.ID=Vastusevariandid.Kysimuse_ID WHERE Kysimused.Lang IN (" & Kohat2itjad & ") ORDER BY Kysimused.Lang,Kysimused.ID", Myconnect)
                         For Each Keel As String In Keeled
                             Mydataadapter.SelectCommand.Parameters.AddWithValue("?", Keel)
                         Next
@@ -176,11 +176,11 @@ Public Class Form1
                             mWriter.WriteStartElement("kysimused", Nothing)
 
                             For Each dRow In Mydataset.Tables(0).Rows
-                                ' A new KID starts a new kysimus element. ArvutiID is "" only
+                                ' A new KID starts a new kysimus element. EelmineID is "" only
                                 ' before the first question, so the previous element is closed on
                                 ' every change except the first.
-                                If Object.Equals(ArvutiID, dRow.Item("KID").ToString) = False Then
-                                    If Object.Equals(ArvutiID, "") = False Then
+                                If Object.Equals(EelmineID, dRow.Item("KID").ToString) = False Then
+                                    If Object.Equals(EelmineID, "") = False Then
                                         mWriter.WriteEndElement()
                                     End If
                                     With mWriter
@@ -208,27 +208,27 @@ Public Class Form1
                                         .WriteEndAttribute()
 
                                     End With
-                                    Dim Yfil As String = ""
+                                    Dim Pildi_sisu As String = ""
                                     ' The pilt element is written even when the picture name is
                                     ' empty, the file is missing or reading fails. Every kysimus
                                     ' therefore has exactly one pilt, written before its vv
                                     ' children.
                                     If Object.Equals(dRow.Item("Pilt").ToString, "") = False Then
                                         If File.Exists(ROOT_PIX & dRow.Item("Pilt").ToString) Then
-                                            Yfil = GetFile(ROOT_PIX & dRow.Item("Pilt").ToString)
+                                            Pildi_sisu = GetFile(ROOT_PIX & dRow.Item("Pilt").ToString)
                                             Application.DoEvents()
                                         End If
                                     End If
 
                                     With mWriter
                                         .WriteStartElement("pilt", Nothing)
-                                        .WriteString(Yfil)
+                                        .WriteString(Pildi_sisu)
                                         .WriteEndElement()
                                     End With
 
                                     ' KOK counts questions, not answer rows.
                                     KOK += 1
-                                    ArvutiID = dRow.Item("KID").ToString
+                                    EelmineID = dRow.Item("KID").ToString
                                     Label3.Text = KOK.ToString & vbCrLf & Grupid.ToString & vbCrLf & Piletid.ToString
                                     Application.DoEvents()
                                 End If
@@ -249,7 +249,7 @@ Public Class Form1
                             Next
                             ' When there were no rows, no kysimus is open, so only kysimused is
                             ' closed.
-                            If Object.Equals(ArvutiID, "") = False Then mWriter.WriteEndElement()
+                            If Object.Equals(EelmineID, "") = False Then mWriter.WriteEndElement()
                             mWriter.WriteEndElement()
                         End If
 
@@ -260,10 +260,10 @@ Public Class Form1
                             Mydataset.Clear()
                             ' Resetting this value keeps the first group from closing an element
                             ' that is not open.
-                            ArvutiID = ""
+                            EelmineID = ""
 
                             Myconnect.Open()
-                            Mydataadapter = New OleDbDataAdapter("SELECT Grupid.ID AS GID,* FROM (Grupid) LEFT JOIN Grupi_kysimused ON Grupid.ID=Grupi_kysimused.Grupi_ID WHERE Grupid.Lang IN (" & Kysimused & ") ORDER BY Grupid.Lang,Grupid.ID", Myconnect)
+                            Mydataadapter = New OleDbDataAdapter("SELECT Grupid.ID AS GID,* FROM (Grupid) LEFT JOIN Grupi_kysimused ON Grupid.ID=Grupi_kysimused.Grupi_ID WHERE Grupid.Lang IN (" & Kohat2itjad & ") ORDER BY Grupid.Lang,Grupid.ID", Myconnect)
                             For Each Keel As String In Keeled
                                 Mydataadapter.SelectCommand.Parameters.AddWithValue("?", Keel)
                             Next
@@ -275,8 +275,8 @@ Public Class Form1
                                 mWriter.WriteStartElement("grupid", Nothing)
 
                                 For Each dRow In Mydataset.Tables(0).Rows
-                                    If Object.Equals(ArvutiID, dRow.Item("GID").ToString) = False Then
-                                        If Object.Equals(ArvutiID, "") = False Then mWriter.WriteEndElement()
+                                    If Object.Equals(EelmineID, dRow.Item("GID").ToString) = False Then
+                                        If Object.Equals(EelmineID, "") = False Then mWriter.WriteEndElement()
 
                                         With mWriter
                                             .WriteStartElement("grupp", Nothing)
@@ -301,7 +301,7 @@ Public Class Form1
                                         End With
 
                                         Grupid += 1
-                                        ArvutiID = dRow.Item("GID").ToString
+                                        EelmineID = dRow.Item("GID").ToString
                                         Label3.Text = KOK.ToString & vbCrLf & Grupid.ToString & vbCrLf & Piletid.ToString
                                         Application.DoEvents()
                                     End If
@@ -311,20 +311,20 @@ Public Class Form1
                                         .WriteEndElement()
                                     End With
                                 Next
-                                If Object.Equals(ArvutiID, "") = False Then mWriter.WriteEndElement()
+                                If Object.Equals(EelmineID, "") = False Then mWriter.WriteEndElement()
                                 mWriter.WriteEndElement()
                             End If
                         End If
 
                         If CheckBox2.Checked = True Then
 
-                            ArvutiID = ""
+                            EelmineID = ""
                             Mydataset.Clear()
                             Myconnect.Open()
                             ' Both tables have a Kysimusi column, so the aliases keep them apart.
                             ' PKysimusi is the ticket's value. GKysimusi comes from the
                             ' Pileti_seaded row joined to that ticket.
-                            Mydataadapter = New OleDbDataAdapter("SELECT Piletid.ID AS PID,Piletid.Kysimusi AS PKysimusi,Pileti_seaded.Kysimusi AS GKysimusi,* FROM (Piletid) LEFT JOIN Pileti_seaded ON Piletid.ID=Pileti_seaded.Pileti_ID WHERE Piletid.Lang IN (" & Kysimused & ") ORDER BY Piletid.Lang,Piletid.ID", Myconnect)
+                            Mydataadapter = New OleDbDataAdapter("SELECT Piletid.ID AS PID,Piletid.Kysimusi AS PKysimusi,Pileti_seaded.Kysimusi AS GKysimusi,* FROM (Piletid) LEFT JOIN Pileti_seaded ON Piletid.ID=Pileti_seaded.Pileti_ID WHERE Piletid.Lang IN (" & Kohat2itjad & ") ORDER BY Piletid.Lang,Piletid.ID", Myconnect)
                             For Each Keel As String In Keeled
                                 Mydataadapter.SelectCommand.Parameters.AddWithValue("?", Keel)
                             Next
@@ -336,8 +336,8 @@ Public Class Form1
                                 mWriter.WriteStartElement("piletid", Nothing)
 
                                 For Each dRow In Mydataset.Tables(0).Rows
-                                    If Object.Equals(ArvutiID, dRow.Item("PID").ToString) = False Then
-                                        If Object.Equals(ArvutiID, "") = False Then mWriter.WriteEndElement()
+                                    If Object.Equals(EelmineID, dRow.Item("PID").ToString) = False Then
+                                        If Object.Equals(EelmineID, "") = False Then mWriter.WriteEndElement()
 
                                         With mWriter
                                             .WriteStartElement("pilet", Nothing)
@@ -376,7 +376,7 @@ Public Class Form1
                                         End With
 
                                         Piletid += 1
-                                        ArvutiID = dRow.Item("PID").ToString
+                                        EelmineID = dRow.Item("PID").ToString
                                         Label3.Text = KOK.ToString & vbCrLf & Grupid.ToString & vbCrLf & Piletid.ToString
                                         Application.DoEvents()
                                     End If
@@ -398,7 +398,7 @@ Public Class Form1
                                         .WriteEndElement()
                                     End With
                                 Next
-                                If Object.Equals(ArvutiID, "") = False Then mWriter.WriteEndElement()
+                                If Object.Equals(EelmineID, "") = False Then mWriter.WriteEndElement()
                                 mWriter.WriteEndElement()
                             End If
                         End If
@@ -599,23 +599,23 @@ Public Class Form1
         Dim BinKaust As String = ROOT_BIN
         Dim PildiKaust As String = ROOT_PIX
         Dim JET3File As String = "andmed.mdb"
-        Dim LogiFail As String = "testconf.inf"
+        Dim KonfFail As String = "testconf.inf"
         Dim TESTS_Database_Directory As String = "TESTS_Database_Directory"
         Dim TESTS_Pictures_Directory As String = "TESTS_Pictures_Directory"
         '---------------------------------------------------
 
         Dim RL As String = ""
         Dim conval As String = ""
-        Dim dbstatus As Boolean = False
+        Dim KonfOlemas As Boolean = False
         Dim DBOK As Boolean = False
         Dim PixOK As Boolean = False
 
 
         If File.Exists(BinKaust & "ikoon.ico") Then Me.Icon = New Icon(BinKaust & "ikoon.ico")
         If IO.Directory.Exists(BinKaust) = True Then
-            If File.Exists(BinKaust & LogiFail) Then
+            If File.Exists(BinKaust & KonfFail) Then
                 Dim myFile As System.IO.StreamReader
-                myFile = File.OpenText(BinKaust & LogiFail)
+                myFile = File.OpenText(BinKaust & KonfFail)
                 ' The first line is read here and then replaced at the top of the loop before it
                 ' is parsed, so it is never used as a setting.
                 RL = myFile.ReadLine
@@ -629,7 +629,7 @@ Public Class Form1
                         ' Only lines with exactly one "=" are read. A value that contains "=" is
                         ' skipped.
                         If Data.Length = 2 Then
-                            dbstatus = True
+                            KonfOlemas = True
                             If Object.Equals(Data(0).ToString.Trim, TESTS_Database_Directory) Then
                                 AndmeKaust = Data(1).ToString.Trim & "\"
                                 DBOK = True
@@ -644,9 +644,9 @@ Public Class Form1
                 myFile.Close()
                 ' Once the file holds any key=value line, both directory keys become required.
                 ' With no such lines, the default folders under the startup path are used.
-                If dbstatus = True Then
+                If KonfOlemas = True Then
                     If DBOK = False Or PixOK = False Then
-                        MsgBox(DICT.get_str("GETA_01") & BinKaust & LogiFail & vbCrLf & "Errnum: GETA_01", MsgBoxStyle.Critical Or MsgBoxStyle.OKOnly, DICT.get_str("Viga"))
+                        MsgBox(DICT.get_str("GETA_01") & BinKaust & KonfFail & vbCrLf & "Errnum: GETA_01", MsgBoxStyle.Critical Or MsgBoxStyle.OKOnly, DICT.get_str("Viga"))
                         End
                     End If
                 End If
@@ -660,7 +660,7 @@ Public Class Form1
             If File.Exists(AndmeKaust & JET3File) Then
                 JETACCESS = "provider=Microsoft.Jet.OLEDB.4.0;data source=" & AndmeKaust & "\" & JET3File & ";Jet OLEDB:Database Password=DB_PASSWORD;"
             Else
-                If dbstatus = True Then
+                If KonfOlemas = True Then
                     MsgBox(DICT.get_str("GETA_02") & vbCrLf & "Errnum: GETA_02", MsgBoxStyle.Critical Or MsgBoxStyle.OKOnly, DICT.get_str("Viga"))
                 Else
                     MsgBox(DICT.get_str("GETA_03") & vbCrLf & "Errnum: GETA_03", MsgBoxStyle.Critical Or MsgBoxStyle.OKOnly, DICT.get_str("Viga"))
@@ -668,7 +668,7 @@ Public Class Form1
                 End
             End If
         Else
-            If dbstatus = True Then
+            If KonfOlemas = True Then
                 MsgBox(DICT.get_str("GETA_02") & vbCrLf & "Errnum: GETA_04", MsgBoxStyle.Critical Or MsgBoxStyle.OKOnly, DICT.get_str("Viga"))
             Else
                 MsgBox(DICT.get_str("GETA_03") & vbCrLf & "Errnum: GETA_05", MsgBoxStyle.Critical Or MsgBoxStyle.OKOnly, DICT.get_str("Viga"))
