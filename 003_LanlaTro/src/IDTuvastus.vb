@@ -534,7 +534,7 @@ Public Class IDTuvastus
         Me.Panel1.Controls.Clear()
         Dim SQLQ As String = ""
         Dim myCnx As OleDb.OleDbConnection = New OleDb.OleDbConnection(MyParent.JETACCESS)
-        Dim myCmd As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter
+        Dim myAdp As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter
         Dim MyDs As DataSet = New DataSet
         Dim Pileteid As Integer = 0
         Alusta = New Button
@@ -676,11 +676,11 @@ Public Class IDTuvastus
             & "GROUP BY Grupi_kysimused.Grupi_ID, Grupid.Grupi_nimi, Grupid.Seletus " _
             & "ORDER BY Grupid.Grupi_nimi"
             myCnx.Open()
-            myCmd = New OleDb.OleDbDataAdapter("SELECT * FROM Piletid WHERE Lang=?", myCnx)
+            myAdp = New OleDb.OleDbDataAdapter("SELECT * FROM Piletid WHERE Lang=?", myCnx)
             ' OleDb binds "?" placeholders by position, and the parameter name is ignored. A
             ' Nothing LANG is passed as an empty string so the parameter always has a value.
-            myCmd.SelectCommand.Parameters.AddWithValue("Lang", If(MyParent.LANG, ""))
-            myCmd.Fill(MyDs)
+            myAdp.SelectCommand.Parameters.AddWithValue("Lang", If(MyParent.LANG, ""))
+            myAdp.Fill(MyDs)
             myCnx.Close()
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -804,14 +804,13 @@ Public Class IDTuvastus
         Dim Min As Integer = 0
         Dim Kysimusi As Integer = 0
         Dim ArrId As Integer = 0
-        Dim kysimustegruppe As Integer = 0
+        Dim Kokku_Kysimusi As Integer = 0
         Dim Pilet As Testiinfo.Pilet
         ArrId = Me.MyParent.Testiinfo.TI_Valitud_grupi_arrID
         Pilet = Me.MyParent.Testiinfo(ArrId)
-        kysimustegruppe = Me.MyParent.Testiinfo.TI_Grupi_kysimusi(ArrId)
-        Dim MaaratudKysimusi As Integer = 0
+        Kokku_Kysimusi = Me.MyParent.Testiinfo.TI_Grupi_kysimusi(ArrId)
         Me.MyParent.Tulem.Tulemus_Pileti_Id = Pilet.Id
-        Me.MyParent.Kysimused.KY_Testis_kysimusi_vastamiseks = kysimustegruppe
+        Me.MyParent.Kysimused.KY_Testis_kysimusi_vastamiseks = Kokku_Kysimusi
         Me.MyParent.Testiinfo.TI_GVigu_v6ib_olla = Pilet.Viguvoibolla
         Me.MyParent.Testiinfo.TI_Testi_aeg = Pilet.Aegaminutites
 
@@ -838,8 +837,8 @@ Public Class IDTuvastus
             End Try
             ' The question count must lie between 1 and the number of questions available for the
             ' selected ticket. For example, with 20 available, "25" and "0" are both rejected.
-            If Kysimusi < 1 Or Kysimusi > kysimustegruppe Then
-                MsgBox(MyParent.Dict.str("Küsimuste arv antud piletis peab jääma vahemikku 1-{0}!", kysimustegruppe.ToString), MsgBoxStyle.Information, MyParent.Dict.str("Viga"))
+            If Kysimusi < 1 Or Kysimusi > Kokku_Kysimusi Then
+                MsgBox(MyParent.Dict.str("Küsimuste arv antud piletis peab jääma vahemikku 1-{0}!", Kokku_Kysimusi.ToString), MsgBoxStyle.Information, MyParent.Dict.str("Viga"))
             Else
                 Me.MyParent.Kysimused.KY_Testis_kysimusi_vastamiseks = Kysimusi.ToString
                 ' A ticket with Id 0 or less cannot start. On success the dialog closes first, and

@@ -17,7 +17,7 @@ Public Class Testiinfo
     Private CLS_Isikukood As String = ""
     Private CLS_Isiku_nimi As String = ""
     Private CLS_Isiku_test As String = ""
-    Private CLS_Testi_tyyp As String = CStr(1)
+    Private CLS_Testi_tyyp As String = "1"
     Private CLS_Testi_kysimusi As Integer = 30
     Private CLS_Testi_grupp As Integer = 0
     Private CLS_Testi_pilet As Integer = 0
@@ -142,31 +142,28 @@ Public Class Testiinfo
     Public WriteOnly Property STI_Grupid() As String
         Set(ByVal Value As String)
             Dim tmp As Pilet
-            Dim aidaArr() As String
+            Dim Osad() As String
             ' Expects exactly six fields, such as "Nimi|Seletus|30|3|30|1": name, description,
             ' questions, allowed mistakes, minutes and id. Any other field count adds nothing, and
             ' a non-numeric number field throws.
-            aidaArr = Split(Value, "|")
-            Dim arrlen As Integer = aidaArr.Length
-            If arrlen = 6 Then
-                tmp.Nimi = aidaArr(0).ToString
-                tmp.Seletus = aidaArr(1).ToString
-                tmp.Kysimusi = CInt(aidaArr(2).Trim)
-                tmp.Viguvoibolla = CInt(aidaArr(3).Trim)
-                tmp.Aegaminutites = CInt(aidaArr(4).Trim)
-                tmp.Id = CInt(aidaArr(5).Trim)
+            Osad = Split(Value, "|")
+            If Osad.Length = 6 Then
+                tmp.Nimi = Osad(0)
+                tmp.Seletus = Osad(1)
+                tmp.Kysimusi = CInt(Osad(2).Trim)
+                tmp.Viguvoibolla = CInt(Osad(3).Trim)
+                tmp.Aegaminutites = CInt(Osad(4).Trim)
+                tmp.Id = CInt(Osad(5).Trim)
                 CLS_Kysimuste_Grupid.Add(tmp)
             End If
         End Set
     End Property
     Default Public ReadOnly Property Item(ByVal sID As Integer) As Pilet
         Get
-            Dim tmp As Pilet
             ' For an index out of range the getter ends without a value, so it gives an empty
             ' Pilet with Nothing strings and zero counts.
             If sID >= 0 And CLS_Kysimuste_Grupid.Count > sID Then
-                tmp = CType(CLS_Kysimuste_Grupid(sID), Pilet)
-                Return tmp
+                Return CType(CLS_Kysimuste_Grupid(sID), Pilet)
             Else
 
             End If
@@ -204,7 +201,7 @@ Public Class Testiinfo
         CLS_Isikukood = ""
         CLS_Isiku_nimi = ""
         CLS_Isiku_test = ""
-        CLS_Testi_tyyp = CStr(1)
+        CLS_Testi_tyyp = "1"
         CLS_Testi_kysimusi = 30
 
         CLS_Testi_grupp = 0

@@ -158,8 +158,8 @@ Public Class Testiinfo
             ' number of fields adds nothing.
             Dim Tmp As String() = Split(Value, "|")
             If Tmp.Length = 6 Then
-                myPilet.Nimi = Tmp(0).ToString
-                myPilet.Seletus = Tmp(1).ToString
+                myPilet.Nimi = Tmp(0)
+                myPilet.Seletus = Tmp(1)
                 ' The last four fields are converted to Integer on assignment, so a non-numeric
                 ' field throws and no group is added.
                 myPilet.Kysimusi = Tmp(2).Trim
