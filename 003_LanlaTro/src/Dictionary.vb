@@ -128,7 +128,7 @@ Public Class Dictionary
     ''' </summary>
     Public Function str(ByVal str_v2ljend As String, ByVal ParamArray str_args() As String) As String
 
-        Dim res As String = Dict_lang
+        Dim str_lang As String = Dict_lang
         ' Returned when the key is unknown or has no text in the current language. Callers get
         ' this marker instead of an exception, and since it has no placeholders the arguments
         ' leave it unchanged.
@@ -138,7 +138,7 @@ Public Class Dictionary
         For Each elem As Dict_v2ljend In Dict_library
             If Object.Equals(str_v2ljend, elem.str_V2ljend) = True Then
                 For Each el As Dict_vaste In elem.arr_Vaste
-                    If Object.Equals(el.str_Lang, res) = True Then
+                    If Object.Equals(el.str_Lang, str_lang) = True Then
                         res_s = el.str_Vaste
                     End If
                 Next
@@ -149,10 +149,10 @@ Public Class Dictionary
         ' occurrence, so a "{0}" used twice gets the same value both times. A Nothing argument
         ' removes the placeholder, as String.Replace does. Replacement runs in argument order, so
         ' an argument that itself contains "{1}" is filled by the next argument.
-        Dim step_m As Integer = 0
+        Dim i As Integer = 0
         For Each elem As String In str_args
-            res_s = res_s.Replace("{" & step_m.ToString & "}", elem)
-            step_m += 1
+            res_s = res_s.Replace("{" & i.ToString & "}", elem)
+            i += 1
         Next
         str = res_s
     End Function

@@ -135,14 +135,14 @@ Public Class Dictionary
         ' language. Callers get it instead of an exception. It holds no "{digit}", so the argument
         ' loop leaves it as is.
         get_str = "{Puuduv väljend}"
-        Dim Cs_val_2ljend As Dict_v2ljend
+        Dim Cs_val_v2ljend As Dict_v2ljend
         ' Linear scan over every phrase on each call. If several entries matched, the last one
         ' would win, but set_str keeps one per phrase and language.
-        For Each Cs_val_2ljend In Dict_library
+        For Each Cs_val_v2ljend In Dict_library
 
-            If (Equals(str_v2ljend, Cs_val_2ljend.str_V2ljend)) Then
+            If (Equals(str_v2ljend, Cs_val_v2ljend.str_V2ljend)) Then
                 Dim Cs_val_vaste As Dict_vaste
-                For Each Cs_val_vaste In Cs_val_2ljend.arr_Vaste
+                For Each Cs_val_vaste In Cs_val_v2ljend.arr_Vaste
 
                     ' str_lang is an Object holding the String from Dict_lang, so Equals compares
                     ' by value.
