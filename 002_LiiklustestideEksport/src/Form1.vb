@@ -598,7 +598,7 @@ Public Class Form1
         Dim AndmeKaust As String = ROOT_DB
         Dim BinKaust As String = ROOT_BIN
         Dim PildiKaust As String = ROOT_PIX
-        Dim JET3File As String = "andmed.mdb"
+        Dim AndmeFail As String = "andmed.mdb"
         Dim KonfFail As String = "testconf.inf"
         Dim TESTS_Database_Directory As String = "TESTS_Database_Directory"
         Dim TESTS_Pictures_Directory As String = "TESTS_Pictures_Directory"
@@ -657,8 +657,8 @@ Public Class Form1
         ROOT_DB = AndmeKaust
         ROOT_PIX = PildiKaust
         If IO.Directory.Exists(AndmeKaust) = True Then
-            If File.Exists(AndmeKaust & JET3File) Then
-                JETACCESS = "provider=Microsoft.Jet.OLEDB.4.0;data source=" & AndmeKaust & "\" & JET3File & ";Jet OLEDB:Database Password=DB_PASSWORD;"
+            If File.Exists(AndmeKaust & AndmeFail) Then
+                JETACCESS = "provider=Microsoft.Jet.OLEDB.4.0;data source=" & AndmeKaust & "\" & AndmeFail & ";Jet OLEDB:Database Password=DB_PASSWORD;"
             Else
                 If KonfOlemas = True Then
                     MsgBox(DICT.get_str("GETA_02") & vbCrLf & "Errnum: GETA_02", MsgBoxStyle.Critical Or MsgBoxStyle.OKOnly, DICT.get_str("Viga"))

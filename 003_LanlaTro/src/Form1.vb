@@ -431,7 +431,6 @@ Public Class Form1
         Dim Mybut As Button
         Dim cnt As Integer = 0
         Dim tot1 As Integer = Kysimused.KY_Testis_kysimusi_vastamiseks
-        Dim Cor1 As Integer = 50
         Dim SubNum As Integer
         Dim TopL As Integer = 0
         ' Integer assignment rounds the half to even, so 15 questions give 8 in the left column
@@ -623,8 +622,6 @@ Public Class Form1
     End Sub
     Private Sub Timer1_Timer(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Dim pix As Integer = Panel2.Width - 2
-        Dim tot As Integer = Me.Testiinfo.TI_Testi_aeg
-        Dim prg As Integer = 1
         ' Reaching the limit stops the clock and ends the test without asking.
         If Me.Testiinfo.TI_Kasutatud_minuteid = Me.Testiinfo.TI_Testi_aeg Then
             Timer1.Enabled = False

@@ -70,8 +70,8 @@ Public Class Form1
         Get_ACCESS()
         ' Get_ACCESS runs first, so the identification dialog works with the configured database
         ' path and connection string.
-        Dim TMPRS As New LanlaTro.IDTuvastus(Me)
-        TMPRS.ShowDialog()
+        Dim IdVorm As New LanlaTro.IDTuvastus(Me)
+        IdVorm.ShowDialog()
     End Sub
 
 #End Region
@@ -494,7 +494,6 @@ Public Class Form1
         Dim KY_kokku As Integer = 0
         Dim NUPP As New Button
         Dim KYSID As Integer = Kysimused.KY_Testis_kysimusi_vastamiseks
-        Dim KYSNUPHIGH As Integer = 50
 
         ' Math.Round rounds halves to even, so 5 questions give 2 rows in the first column and 7
         ' give 4.
@@ -569,16 +568,16 @@ Public Class Form1
             Panel5.Controls.Clear()
             Dim LBL_Selector As Label
             Dim CHB_Selector As CheckBox
-            Dim VastusTrues As Boolean
+            Dim Antud As Boolean
             Dim TMPTXT_FROM_VARIANT As Object
 
             For Each TMPTXT_FROM_VARIANT In Variandi_tekst
                 LBL_Selector = New Label
                 CHB_Selector = New CheckBox
-                VastusTrues = False
+                Antud = False
                 ' Saved flags apply only when the question is marked answered. Entries beyond the
                 ' saved array count as unticked.
-                If On_vastatud And (Not Vastatud_vastused Is Nothing) Then VastusTrues = CBool(IIf(Vastatud_vastused.Length > CHKCount, Vastatud_vastused(CHKCount), False))
+                If On_vastatud And (Not Vastatud_vastused Is Nothing) Then Antud = CBool(IIf(Vastatud_vastused.Length > CHKCount, Vastatud_vastused(CHKCount), False))
                 Variandi_nr = Variandi_nr + 1
                 ' Each row steps 31 px down, plus 24 px for every earlier variant longer than 60
                 ' characters. The first row gets -4 (label top -2). The second gets 27, or 51 when
@@ -605,7 +604,7 @@ Public Class Form1
                     .Tag = "Vastusevariant_" & Variandi_nr
                     ' Checked is set before AddHandler, so restoring saved answers does not fire
                     ' S2ti_vastuseid.
-                    .Checked = CBool(IIf(Kysimused.KY_GKysimusele_vastatud(T_VALKYS), VastusTrues, False))
+                    .Checked = CBool(IIf(Kysimused.KY_GKysimusele_vastatud(T_VALKYS), Antud, False))
                 End With
                 AddHandler CHB_Selector.CheckStateChanged, AddressOf Me.S2ti_vastuseid
                 ' Each variant adds its label and then its checkbox. S2ti_vastuseid reads the
@@ -718,8 +717,6 @@ Public Class Form1
     End Sub
     Private Sub Timer1_Timer(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Dim pane_kokku As Integer = Panel2.Width - 2
-        Dim kokku_min As Integer = CInt(Testiinfo.TI_Testi_aeg)
-        Dim aeg_lbl_width As Integer = 1
 
         ' Once used minutes reach the test time, the timer stops and L6PETA_TEST ends the test
         ' without asking.
@@ -938,9 +935,9 @@ Public Class Form1
         F_Testitulemused.ShowDialog()
     End Sub
     Private Sub Valesti_Edasi(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim valitud_indeks_ARRAY, massiivi_pituus As Integer
+        Dim valitud_indeks_ARRAY, massiivi_pikkus As Integer
         Dim arr_valesti_vastatud As Array = Kysimused.KY_Valesti_vastatud_kysimused_ArrID
-        massiivi_pituus = arr_valesti_vastatud.Length
+        massiivi_pikkus = arr_valesti_vastatud.Length
         valitud_indeks_ARRAY = Array.IndexOf(arr_valesti_vastatud, INT_Valesti_kysimuse_id.ToString)
         ' An index not found in the list is treated as the first entry, so stepping starts from
         ' position 0.
@@ -950,7 +947,7 @@ Public Class Form1
             ' Because of the trailing empty entry, the last real entry sits at Length - 2. With
             ' {"2","5",""}, going forward from "2" (index 0) passes the test 1 < 2 and moves to
             ' "5". From "5" (index 1) the test 2 < 2 fails and the review wraps to "2".
-            If valitud_indeks_ARRAY + 1 < massiivi_pituus - 1 Then
+            If valitud_indeks_ARRAY + 1 < massiivi_pikkus - 1 Then
                 INT_Valesti_kysimuse_id = arr_valesti_vastatud(valitud_indeks_ARRAY + 1)
             Else
                 INT_Valesti_kysimuse_id = arr_valesti_vastatud(0)
@@ -959,9 +956,9 @@ Public Class Form1
         Valesti_n2itakysimust()
     End Sub
     Private Sub Valesti_Tagasi(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim valitud_indeks_ARRAY, massiivi_pituus As Integer
+        Dim valitud_indeks_ARRAY, massiivi_pikkus As Integer
         Dim arr_valesti_vastatud As Array = Kysimused.KY_Valesti_vastatud_kysimused_ArrID
-        massiivi_pituus = arr_valesti_vastatud.Length
+        massiivi_pikkus = arr_valesti_vastatud.Length
         valitud_indeks_ARRAY = Array.IndexOf(arr_valesti_vastatud, INT_Valesti_kysimuse_id.ToString)
         If valitud_indeks_ARRAY = -1 Then valitud_indeks_ARRAY = 0
         Application.DoEvents()
@@ -997,11 +994,11 @@ Public Class Form1
         CHKCount = 0
         Dim LBL_Selector As New Label
         Dim CHB_Selector As New CheckBox
-        Dim CHB_Selector_vale As New CheckBox
+        Dim CHB_Selector_oige As New CheckBox
         Dim PIC_Vale As New PictureBox
         Dim PIC_Oige As New PictureBox
-        Dim TMPCheckedVale As Boolean = False
-        Dim TMPCheckedOige As Boolean = False
+        Dim Antud_m2rk As Boolean = False
+        Dim Oige_m2rk As Boolean = False
         Dim MyImage_oige, MyImage_vale, MyImage_tyhi As Bitmap
         Dim Kaust_kust_piltlae As String
         Kaust_kust_piltlae = ROOT_BIN
@@ -1011,11 +1008,11 @@ Public Class Form1
             Dim TMPTXT_FROM_VARIANT As Object
             For Each TMPTXT_FROM_VARIANT In Variandi_tekst
                 LBL_Selector = New Label
-                TMPCheckedVale = False
-                TMPCheckedOige = False
-                If On_vastatud And (Not Vastatud_vastused Is Nothing) Then TMPCheckedVale = CBool(IIf(Vastatud_vastused.Length > CHKCount, Vastatud_vastused(CHKCount), False))
+                Antud_m2rk = False
+                Oige_m2rk = False
+                If On_vastatud And (Not Vastatud_vastused Is Nothing) Then Antud_m2rk = CBool(IIf(Vastatud_vastused.Length > CHKCount, Vastatud_vastused(CHKCount), False))
                 ' A correct flag counts only when it equals 1.
-                If (Not Oigevalid Is Nothing) Then TMPCheckedOige = CBool(IIf(IIf(Oigevalid.Length > CHKCount, Oigevalid(CHKCount), 0) = 1, True, False))
+                If (Not Oigevalid Is Nothing) Then Oige_m2rk = CBool(IIf(IIf(Oigevalid.Length > CHKCount, Oigevalid(CHKCount), 0) = 1, True, False))
                 Variandi_nr = Variandi_nr + 1
                 Rea_top = (Pikki_ridu * 24) + (Variandi_nr * 24) + (Variandi_nr * 7) - 35
                 Rea_k6rgus = CInt(IIf(CStr(TMPTXT_FROM_VARIANT).Length > 60, 48, 24))
@@ -1046,7 +1043,7 @@ Public Class Form1
                         .Left = 608
                         .Width = 20
                         .Height = 20
-                        .Image = IIf(TMPCheckedVale, MyImage_vale, MyImage_tyhi)
+                        .Image = IIf(Antud_m2rk, MyImage_vale, MyImage_tyhi)
                         .SizeMode = PictureBoxSizeMode.StretchImage
                         .BorderStyle = BorderStyle.None
                         .Visible = True
@@ -1056,7 +1053,7 @@ Public Class Form1
                         .Left = 658
                         .Width = 20
                         .Height = 20
-                        .Image = IIf(TMPCheckedOige, MyImage_oige, MyImage_tyhi)
+                        .Image = IIf(Oige_m2rk, MyImage_oige, MyImage_tyhi)
                         .SizeMode = PictureBoxSizeMode.StretchImage
                         .BorderStyle = BorderStyle.None
                         .Visible = True
@@ -1065,22 +1062,22 @@ Public Class Form1
                     Panel5.Controls.Add(PIC_Oige)
                 Else
                     CHB_Selector = New CheckBox
-                    CHB_Selector_vale = New CheckBox
+                    CHB_Selector_oige = New CheckBox
                     With CHB_Selector
                         .Top = Rea_top + 2
                         .Left = 608
                         .Tag = "Vastusevariant_" & Variandi_nr
-                        .Checked = CBool(IIf(Kysimused.KY_GKysimusele_vastatud(T_VALKYS), TMPCheckedVale, False))
+                        .Checked = CBool(IIf(Kysimused.KY_GKysimusele_vastatud(T_VALKYS), Antud_m2rk, False))
                         .Enabled = False
                     End With
-                    With CHB_Selector_vale
+                    With CHB_Selector_oige
                         .Top = Rea_top + 2
                         .Left = 608 + 50
                         .Tag = "Vastusevariant_" & Variandi_nr
-                        .Checked = TMPCheckedOige
+                        .Checked = Oige_m2rk
                         .Enabled = False
                     End With
-                    Panel5.Controls.Add(CHB_Selector_vale)
+                    Panel5.Controls.Add(CHB_Selector_oige)
                     Panel5.Controls.Add(CHB_Selector)
                 End If
                 Panel5.Controls.Add(LBL_Selector)
