@@ -221,7 +221,7 @@ Public Class Form1
         Dim KY_kokkuloodud As Boolean
         Dim MitmesKysimus As Random
         Dim SQL_IN_loend As String = "("
-        Dim TMPDSETKYSIMUSED_vastusvariandid As Object = ""
+        Dim TMP_tekst As Object = ""
 
         TMP_GR = Testiinfo(Testiinfo.TI_Valitud_grupi_arrID)
         KYS_testikysimusi = CInt(Testiinfo.TI_Testi_kysimusi)
@@ -270,12 +270,12 @@ Public Class Form1
             ' If no group row qualifies, the list stays "(" and the queries below end in the
             ' RNDQ_02 message.
             If KY_Tempgruppi_id.Count > 0 Then
-                TMPDSETKYSIMUSED_vastusvariandid = ""
+                TMP_tekst = ""
                 For Each Grupp As Object In KY_Tempgruppi_id
                     ' Builds an IN list, so groups 3 and 7 give "(3,7)". The separator is empty
                     ' before the first item and a comma after it.
-                    SQL_IN_loend = SQL_IN_loend & (TMPDSETKYSIMUSED_vastusvariandid & Grupp.ToString)
-                    TMPDSETKYSIMUSED_vastusvariandid = ","
+                    SQL_IN_loend = SQL_IN_loend & (TMP_tekst & Grupp.ToString)
+                    TMP_tekst = ","
                 Next
                 SQL_IN_loend = SQL_IN_loend & ")"
             End If
@@ -388,11 +388,11 @@ Public Class Form1
                 Exit Sub
             End If
 
-            TMPDSETKYSIMUSED_vastusvariandid = ""
+            TMP_tekst = ""
             SQL_IN_loend = "("
             For Each Valitud As Object In KY_ArrGKysimus
-                SQL_IN_loend = SQL_IN_loend & (TMPDSETKYSIMUSED_vastusvariandid & Valitud.ToString)
-                TMPDSETKYSIMUSED_vastusvariandid = ","
+                SQL_IN_loend = SQL_IN_loend & (TMP_tekst & Valitud.ToString)
+                TMP_tekst = ","
             Next
             SQL_IN_loend = SQL_IN_loend & ")"
 
@@ -475,9 +475,9 @@ Public Class Form1
                         KYS_uus_kysimus.Kysimuse_oigedvaled = Segatud_oigevaled
                         KYS_uus_kysimus.Kysimuse_vastusevariandid = Segatud_variandid
                     End If
-                    TMPDSETKYSIMUSED_vastusvariandid = ""
+                    TMP_tekst = ""
                     For KY_kysimusidetempid = 0 To Segatud_variandid.Length - 1
-                        TMPDSETKYSIMUSED_vastusvariandid = TMPDSETKYSIMUSED_vastusvariandid & (vbCrLf & Segatud_variandid(KY_kysimusidetempid))
+                        TMP_tekst = TMP_tekst & (vbCrLf & Segatud_variandid(KY_kysimusidetempid))
                     Next
                     Kysimused.KY_Lisa_kys = KYS_uus_kysimus
                 Next
@@ -803,7 +803,7 @@ Public Class Form1
                         Oige_Vastatud = Oige_Vastatud + 1
                     Else
                         ' Indices are zero-based and each one is followed by a comma. After the
-                        ' split below the array therefore ends with an empty entry: for wrong
+                        ' split below, the array therefore ends with an empty entry: for wrong
                         ' questions 2 and 5 it holds {"2","5",""}.
                         veats_text = veats_text & CStr(i) & ","
                         Kysimus_Valitud_Vastatud = Kysimus_Valitud_Vastatud + 1
@@ -1114,15 +1114,15 @@ Public Class Form1
     Private Sub Get_ACCESS()
         'ALUSTAMINE======================================================================================================================================
         Dim aACC_CONN As System.Data.OleDb.OleDbConnection
-        Dim oDA As New System.Data.OleDb.OleDbDataAdapter, DPATH As String, DPATH_BOLD As String, BINPATH As String, PICSPATH As String, nname As String, inam As String
+        Dim oDA As New System.Data.OleDb.OleDbDataAdapter, DPATH As String, DBPATH As String, BINPATH As String, PICSPATH As String, DBFILE As String, CONFFILE As String
         Dim is_conf_file As Boolean
         Dim oDS As New System.Data.DataSet()
         DPATH = ROOT
-        DPATH_BOLD = ROOT_DB
+        DBPATH = ROOT_DB
         BINPATH = ROOT_BIN
         PICSPATH = ROOT_PIX
-        nname = "andmed.mdb"
-        inam = "testconf.inf"
+        DBFILE = "andmed.mdb"
+        CONFFILE = "testconf.inf"
         Dim textLine As String = "", readLine As String = "", SETING_DBP As String = "TESTS_Database_Directory", SETING_PICSP As String = "TESTS_Pictures_Directory"
         Dim gotDBP, gotpicsp As Boolean
         Dim arr_ReadLine As String()
@@ -1132,9 +1132,9 @@ Public Class Form1
         Dim LitsentsiNimi As String = ""
         If IO.File.Exists(BINPATH & "ikoon.ico") Then Me.Icon = New Icon(BINPATH & "ikoon.ico")
         If IO.Directory.Exists(BINPATH) Then
-            If IO.File.Exists(BINPATH & inam) Then
+            If IO.File.Exists(BINPATH & CONFFILE) Then
                 Dim sReadr As IO.StreamReader
-                sReadr = IO.File.OpenText(BINPATH & inam)
+                sReadr = IO.File.OpenText(BINPATH & CONFFILE)
                 ' This first line is read and never parsed, so settings are taken from the second
                 ' line on. At end of file readLine becomes " ", and the last pass does nothing.
                 textLine = sReadr.ReadLine
@@ -1149,7 +1149,7 @@ Public Class Form1
                             If arr_ReadLine.Length = 2 Then
                                 is_conf_file = True
                                 If Object.Equals(arr_ReadLine(0).ToString.Trim, SETING_DBP) Then
-                                    DPATH_BOLD = arr_ReadLine(1).ToString.Trim & "/"
+                                    DBPATH = arr_ReadLine(1).ToString.Trim & "/"
                                     gotDBP = True
                                 End If
 
@@ -1177,12 +1177,12 @@ Public Class Form1
 
         ' These replace the defaults, so database and picture paths come from the configuration
         ' from here on.
-        ROOT_DB = DPATH_BOLD
+        ROOT_DB = DBPATH
         ROOT_PIX = PICSPATH
 
-        If IO.Directory.Exists(DPATH_BOLD) Then
-            If IO.File.Exists(DPATH_BOLD & nname) Then
-                JETACCESS = "provider=Microsoft.Jet.OLEDB.4.0;data source=" & DPATH_BOLD & "/" & nname & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
+        If IO.Directory.Exists(DBPATH) Then
+            If IO.File.Exists(DBPATH & DBFILE) Then
+                JETACCESS = "provider=Microsoft.Jet.OLEDB.4.0;data source=" & DBPATH & "/" & DBFILE & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
             Else
                 If is_conf_file Then
                     MsgBox(Dict.Str("GETA_02") & vbCrLf & "Errnum: GETA_02", MsgBoxStyle.Critical, Dict.Str("Viga")) 'VIGA: andmebaasi pole, conffaili positiivne
