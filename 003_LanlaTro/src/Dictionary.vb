@@ -81,11 +81,11 @@ Public Class Dictionary
             ' keys that differ only in case or spacing are separate entries.
             If Object.Equals(elem.str_V2ljend, str_v2ljend) = True Then
                 flag = True
-                For Each el As Dict_vaste In elem.arr_Vaste
+                For idx As Integer = 0 To elem.arr_Vaste.Count - 1
+                    Dim el As Dict_vaste = CType(elem.arr_Vaste(idx), Dict_vaste)
                     If Object.Equals(el.str_Lang, str_lang) = True Then
                         flag_lang = True
                         ' el is a copy of the stored structure: the changed copy takes its place.
-                        Dim idx As Integer = elem.arr_Vaste.IndexOf(el)
                         el.str_Vaste = str_vaste
                         elem.arr_Vaste(idx) = el
                         Exit For
